@@ -23,7 +23,7 @@ Public Class frmPrincipal
     Private Sub frmPrincipal_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
         'Agregar aca todas las inicializaciones que se necesitan
-        If Not (oGen.Inicializar(GlobalVars.servidorSQL, "RENROVAN000", GlobalVars.usuarioSQL, GlobalVars.passwordSQL, True, 30, False)) Then
+        If Not (oGen.Inicializar(GlobalVars.servidorSQL, "DAZ000", GlobalVars.usuarioSQL, GlobalVars.passwordSQL, True, 30, False)) Then
             MessageBox.Show($"Error conectando al servidor {GlobalVars.servidorSQL}{Environment.NewLine}La aplicación se cerrará", "Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Application.Exit()
         End If

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmPrincipal_old
-    Inherits WINDAZ4.Controles.Formularios.frmMenuDAZ
+    Inherits WINDAZ4.Controles.Formularios.frmMenuRENROVAN
 
     'Form reemplaza a Dispose para limpiar la lista de componentes.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -39,7 +39,7 @@ Partial Class frmPrincipal_old
         Me.picRepSueldos = New System.Windows.Forms.PictureBox()
         Me.lblImportarClipper = New System.Windows.Forms.Label()
         Me.picImportarClipper = New System.Windows.Forms.PictureBox()
-        CType(Me.picDAZ, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.picRENROVAN, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.picEmpresa, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.picSiRADIG, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.picRetencion, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -301,7 +301,7 @@ Partial Class frmPrincipal_old
         Me.Name = "frmPrincipal"
         Me.Text = "AFIP"
         Me.Controls.SetChildIndex(Me.lblSinSistemas, 0)
-        Me.Controls.SetChildIndex(Me.picDAZ, 0)
+        Me.Controls.SetChildIndex(Me.picRENROVAN, 0)
         Me.Controls.SetChildIndex(Me.picEmpresa, 0)
         Me.Controls.SetChildIndex(Me.btnSalir, 0)
         Me.Controls.SetChildIndex(Me.lblUsuario, 0)
@@ -322,7 +322,7 @@ Partial Class frmPrincipal_old
         Me.Controls.SetChildIndex(Me.lblRepSueldos, 0)
         Me.Controls.SetChildIndex(Me.picImportarClipper, 0)
         Me.Controls.SetChildIndex(Me.lblImportarClipper, 0)
-        CType(Me.picDAZ, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.picRENROVAN, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.picEmpresa, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.picSiRADIG, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.picRetencion, System.ComponentModel.ISupportInitialize).EndInit()

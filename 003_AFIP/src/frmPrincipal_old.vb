@@ -2,7 +2,7 @@ Imports WINDAZ4.Controles.Formularios
 Imports WINDAZ4
 
 Public Class frmPrincipal_old
-    Inherits WINDAZ4.Controles.Formularios.frmMenuDAZ
+    Inherits WINDAZ4.Controles.Formularios.frmMenuRENROVAN
 
     ''' <summary>
     ''' These are Shared, so every instance of this form uses the same objects.

@@ -1,0 +1,77 @@
+Imports System.IO
+Imports System.Net.Sockets
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the SQL Server stand-in once for the whole run, on a fresh folder: the local server with
+''' stubs/SqlServer/local.sql, then each company-side update script under its local name, so DAZ000
+''' and DAZ001 hold the project's tables as the Updater would leave them. GlobalVars points at it.
+''' </summary>
+Public Class Servidor
+    Implements IDisposable
+
+    Public Shared ReadOnly Raiz As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Servidor).Assembly.Location), ".."))
+    Public Const Puerto As Integer = 14390
+    Public ReadOnly Datos As String = Path.Combine(Path.GetTempPath(), "tests-sql-" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly procesos As New List(Of Process)
+
+    Public Sub New()
+        Directory.CreateDirectory(Datos)
+        Dim seeds As New List(Of String) From {Path.Combine(Raiz, "stubs", "SqlServer", "local.sql")}
+        For Each par In {({"UPDATE_RENROVAN000", "DAZ000"}), ({"UPDATE_DAZXXX", "DAZ001"}), ({"UPDATE_WOXXX", "WO001"}), ({"UPDATE_COXXX", "CO001"})}
+            Dim origen As String = Path.Combine(Raiz, "sql", par(0) & ".sql")
+            If Not File.Exists(origen) Then Continue For
+            Dim destino As String = Path.Combine(Datos, par(1) & ".sql")
+            File.WriteAllText(destino, File.ReadAllText(origen).Replace("CREATE DATABASE [" & par(0) & "]", "").Replace(par(0), par(1)))
+            seeds.Add(destino)
+        Next
+        Iniciar(Puerto, Path.Combine(Datos, "local"), seeds)
+        WINDAZ4.GlobalVars.servidorSQL = "127.0.0.1," & Puerto
+        WINDAZ4.GlobalVars.usuarioSQL = "sa"
+        WINDAZ4.GlobalVars.passwordSQL = "sa"
+        WINDAZ4.GlobalVars.nEmpresa = 1
+    End Sub
+
+    ''' <summary>
+    ''' Starts one stand-in and waits until its port answers.
+    ''' </summary>
+    Public Sub Iniciar(puerto As Integer, carpeta As String, seeds As IEnumerable(Of String))
+        Dim args As String = $"""{Path.Combine(Raiz, "bin", "SqlServer", "SqlServer.dll")}"" --port {puerto} --data ""{carpeta}""" &
+            String.Concat(seeds.Select(Function(s) $" --seed ""{s}"""))
+        Dim p As Process = Process.Start(New ProcessStartInfo("dotnet", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        procesos.Add(p)
+        For i As Integer = 1 To 600
+            Try
+                Using c As New TcpClient("127.0.0.1", puerto)
+                    Return
+                End Using
+            Catch ex As SocketException
+                If p.HasExited Then Throw New InvalidOperationException("El servidor SQL no arrancó")
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
+        Throw New TimeoutException("El servidor SQL no responde")
+    End Sub
+
+    ''' <summary>
+    ''' An open connection to base on the local stand-in.
+    ''' </summary>
+    Public Function Abrir(base As String) As SqlConnection
+        Dim acd As New WINDAZ4.Configuraciones.AccesoDatos
+        Dim err As String = String.Empty
+        If Not acd.Abrir(WINDAZ4.GlobalVars.servidorSQL, base, WINDAZ4.GlobalVars.usuarioSQL, WINDAZ4.GlobalVars.passwordSQL, err) Then Throw New InvalidOperationException(err)
+        Return acd.Conexion
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each p As Process In procesos
+            If Not p.HasExited Then p.Kill()
+        Next
+    End Sub
+End Class
+
+<CollectionDefinition("Servidor")>
+Public Class ServidorCollection
+    Implements ICollectionFixture(Of Servidor)
+End Class
