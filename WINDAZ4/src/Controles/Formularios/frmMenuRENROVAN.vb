@@ -1,7 +1,8 @@
 Namespace Controles.Formularios
     ''' <summary>
-    ''' Base of the programs' menus. On Load it opens the shared oAcd on the company database, shows
-    ''' the user and the company, and calls DeshabilitarUI when DAZ000's TA_SIS lacks Sistema.
+    ''' Base of the programs' menus. It shows the user and the company; once on screen it opens the
+    ''' shared oAcd on the company database and calls DeshabilitarUI when DAZ000's TA_SIS lacks
+    ''' Sistema, before the derived menu's own Shown handler runs.
     ''' </summary>
     Public Class frmMenuRENROVAN
         Inherits Form
@@ -31,14 +32,18 @@ Namespace Controles.Formularios
         End Sub
 
         Protected Overrides Sub OnLoad(e As EventArgs)
+            lblUsuario.Text = $"Usuario: {GlobalVars.usuario}    Empresa: DAZ{GlobalVars.nEmpresa:D3}"
+            MyBase.OnLoad(e)
+        End Sub
+
+        Protected Overrides Sub OnShown(e As EventArgs)
             Dim base As String = "DAZ" & GlobalVars.nEmpresa.ToString("D3")
-            lblUsuario.Text = $"Usuario: {GlobalVars.usuario}    Empresa: {base}"
             If oAcd.Abrir(GlobalVars.servidorSQL, base, GlobalVars.usuarioSQL, GlobalVars.passwordSQL, String.Empty) Then
                 Dim sistemas As DataTable = oAcd.Tabla("SELECT S_SISTEMA FROM [DAZ000].[dbo].[TA_SIS] WHERE S_SISTEMA = @sistema", "TA_SIS", Nothing, String.Empty,
                                                        New SqlParameter("@sistema", Sistema))
                 If sistemas Is Nothing OrElse sistemas.Rows.Count = 0 Then DeshabilitarUI()
             End If
-            MyBase.OnLoad(e)
+            MyBase.OnShown(e)
         End Sub
 
         ''' <summary>
