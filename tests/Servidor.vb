@@ -4,9 +4,9 @@ Imports System.Net.Sockets
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Starts the SQL Server stand-in once for the whole run, on a fresh folder: the local server with
-''' stubs/SqlServer/local.sql, then each company-side update script under its local name, so DAZ000
-''' and DAZ001 hold the project's tables as the Updater would leave them. GlobalVars points at it.
+''' Starts the SQL Server stand-in once for the whole run, on a fresh folder: the local databases of
+''' stubs/SqlServer/local.sql, then each update script under its local name, so DAZ000 and DAZ001
+''' hold the project's tables as the Updater would leave them. GlobalVars points at it.
 ''' </summary>
 Public Class Servidor
     Implements IDisposable
@@ -18,15 +18,15 @@ Public Class Servidor
 
     Public Sub New()
         Directory.CreateDirectory(Datos)
-        Dim seeds As New List(Of String) From {Path.Combine(Raiz, "stubs", "SqlServer", "local.sql")}
+        ' One seed: the local databases, then each update script under its local name.
+        Dim seed As New Text.StringBuilder(File.ReadAllText(Path.Combine(Raiz, "stubs", "SqlServer", "local.sql")))
         For Each par In {({"UPDATE_RENROVAN000", "DAZ000"}), ({"UPDATE_DAZXXX", "DAZ001"}), ({"UPDATE_WOXXX", "WO001"}), ({"UPDATE_COXXX", "CO001"})}
             Dim origen As String = Path.Combine(Raiz, "sql", par(0) & ".sql")
-            If Not File.Exists(origen) Then Continue For
-            Dim destino As String = Path.Combine(Datos, par(1) & ".sql")
-            File.WriteAllText(destino, File.ReadAllText(origen).Replace("CREATE DATABASE [" & par(0) & "]", "").Replace(par(0), par(1)))
-            seeds.Add(destino)
+            If File.Exists(origen) Then seed.AppendLine().AppendLine("GO").Append(File.ReadAllText(origen).Replace("CREATE DATABASE [" & par(0) & "]", "").Replace(par(0), par(1)))
         Next
-        Iniciar(Puerto, Path.Combine(Datos, "local"), seeds)
+        Dim archivo As String = Path.Combine(Datos, "seed.sql")
+        File.WriteAllText(archivo, seed.ToString)
+        Iniciar(Puerto, Path.Combine(Datos, "local"), {archivo})
         WINDAZ4.GlobalVars.servidorSQL = "127.0.0.1," & Puerto
         WINDAZ4.GlobalVars.usuarioSQL = "sa"
         WINDAZ4.GlobalVars.passwordSQL = "sa"

@@ -36,13 +36,12 @@ Public Class PopUp
     End Sub
 
     Private Sub btnEnviar_Click(sender As Object, e As EventArgs) Handles btnEnviar.Click
-        Dim carpeta As String = IO.Path.Combine(Application.StartupPath, "Errores")
+        Dim carpeta As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Errores")
         IO.Directory.CreateDirectory(carpeta)
         Using mensaje As New MailMessage("errores@localhost", mail, $"Error en {Application.ProductName} - {usuario} - {base}", ex.ToString),
               cliente As New SmtpClient With {.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory, .PickupDirectoryLocation = carpeta}
             cliente.Send(mensaje)
         End Using
-        MessageBox.Show("El informe del error quedó en " & carpeta, Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
         Close()
     End Sub
 End Class
