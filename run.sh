@@ -33,7 +33,7 @@ case "${1:-}" in
     server 14330 "$DATA/local" stubs/SqlServer/local.sql
     [ -f bin/DAZ001.dat ] || printf 'Servidor=127.0.0.1,14330\nUsuario=sa\nPassword=sa\n' > bin/DAZ001.dat
     echo "servers running; configuration bin/DAZ001.dat" ;;
-  afip) shift; xvfb-run -a mono bin/AFIP.exe "$@" ;;
+  afip) shift; LANG=es_AR.UTF-8 xvfb-run -a mono bin/AFIP.exe "$@" ;;
   updater) shift; mono bin/Updater.exe "$@" ;;
   *) sed -n '2,9p' "$0"; exit 2 ;;
 esac

@@ -16,12 +16,12 @@ Friend Class ConfiguracionUpdater
     ''' inside the class.
     ''' </summary>
     Private ReadOnly _UpdateDbSube000 As String = "UPDATE_SUBE000"
-    Private _UpdateDbRenrovan As String = "UPDATE_DAZXXX"
+    Private _UpdateDbDaz As String = "UPDATE_DAZXXX"
     Private _UpdateDbSube As String = "UPDATE_SUBEXXX"
     Private _UpdateDbWo As String = "UPDATE_WOXXX"
     Private _UpdateDbCo As String = "UPDATE_COXXX"
     Private _UpdateDbTpte As String = "UPDATE_TPTEXXX"
-    Private _UpdateDbRenrovanDoc As String = "UPDATE_DAZDOC"
+    Private _UpdateDbDazDoc As String = "UPDATE_DAZDOC"
 
     Private _EsServerSube As Boolean = False
     Private _EsServerUnificado As String = False
@@ -53,9 +53,9 @@ Friend Class ConfiguracionUpdater
             Return _UpdateDbSube000
         End Get
     End Property
-    Public ReadOnly Property UpdateDbRenrovan() As String
+    Public ReadOnly Property UpdateDbDaz() As String
         Get
-            Return _UpdateDbRenrovan
+            Return _UpdateDbDaz
         End Get
     End Property
     Public ReadOnly Property UpdateDbSube() As String
@@ -84,9 +84,9 @@ Friend Class ConfiguracionUpdater
             Return _UpdateDbTpte
         End Get
     End Property
-    Public ReadOnly Property UpdateDbRenrovanDoc() As String
+    Public ReadOnly Property UpdateDbDazDoc() As String
         Get
-            Return _UpdateDbRenrovanDoc
+            Return _UpdateDbDazDoc
         End Get
     End Property
 

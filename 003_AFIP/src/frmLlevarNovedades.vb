@@ -67,7 +67,7 @@ Public Class frmLlevarNovedades
             Exit Sub
         End Try
         Try
-            pCodGan = Short.Parse(frmPrincipal.oPam.Traer("W80NET", "W04_CODGAN", Nothing).Rows(0)("P_VALOR"))
+            pCodGan = Short.Parse(frmPrincipal.oPam.Traer("W04NET", "W04_CODGAN", Nothing).Rows(0)("P_VALOR"))
         Catch ex As Exception
             strError = frmPrincipal.oPam.MessageError
             Exit Sub

@@ -266,11 +266,12 @@ Partial Public Class Session
         SplitSelect(t, ls, le, items, ia, ib)
         Dim assign = t.Count > ls + 1 AndAlso t(ls).Kind = TK.Var AndAlso t(ls + 1).Kind = TK.Op AndAlso t(ls + 1).Text = "="
         Dim nt As New List(Of Tok)(Rng(t, 0, ls))
-        Dim targets As New List(Of String)
+        Dim targets As New List(Of String), exprs As New List(Of List(Of Tok))
         Dim nc = 0
         For Each it In items
             Dim a = it(0), b = it(1)
             If nt.Count > ls Then nt.Add(New Tok(TK.Comma, ","))
+            exprs.Add(Nothing)
             If assign Then
                 targets.Add(t(a).Text)
                 nt.AddRange(Rng(t, a + 2, b))
@@ -278,6 +279,7 @@ Partial Public Class Session
             End If
             If b - a > 2 AndAlso t(a + 1).Kind = TK.Op AndAlso t(a + 1).Text = "=" AndAlso (t(a).Kind = TK.QName OrElse t(a).Kind = TK.Str OrElse t(a).IsName) Then
                 nt.AddRange(Rng(t, a + 2, b)) : nt.Add(New Tok(TK.Word, "AS")) : nt.Add(New Tok(TK.QName, t(a).Text))
+                exprs(exprs.Count - 1) = Rng(t, a + 2, b)
                 Continue For
             End If
             nt.AddRange(Rng(t, a, b))
@@ -290,12 +292,32 @@ Partial Public Class Session
                 (t(b - 2).IsW("AS") OrElse IsOperandEnd(t(b - 2)))
             If hasAlias AndAlso last.Kind = TK.Str Then nt(nt.Count - 1) = New Tok(TK.QName, last.Text)
             If Not simple AndAlso Not hasAlias Then nt.Add(New Tok(TK.Raw, "AS ""__nc" & nc & """")) : nc += 1
+            If Not simple Then exprs(exprs.Count - 1) = Rng(t, a, If(Not hasAlias, b, If(t(b - 2).IsW("AS"), b - 2, b - 1)))
         Next
         nt.AddRange(Rng(t, le, If(ia >= 0, ia, t.Count)))
         If ia >= 0 Then nt.AddRange(Rng(t, ib))
         Dim cols As List(Of ColInfo) = Nothing
         Dim sql = Translate(nt)
+        Dim colTypes As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        For Each tb In trTables
+            Using c = Conn.CreateCommand()
+                c.CommandText = $"SELECT * FROM {tb} LIMIT 0"
+                Using r = c.ExecuteReader()
+                    For k = 0 To r.FieldCount - 1
+                        Try : colTypes.TryAdd(r.GetName(k), r.GetDataTypeName(k)) : Catch : End Try
+                    Next
+                End Using
+            End Using
+        Next
         Dim rows = Query(sql, sc, cols)
+        Dim isStar As Predicate(Of Integer()) = Function(it) t(it(1) - 1).Kind = TK.Op AndAlso t(it(1) - 1).Text = "*"
+        Dim star1 = items.FindIndex(isStar), star2 = items.FindLastIndex(isStar)
+        For k = 0 To exprs.Count - 1
+            Dim j = If(star1 < 0 OrElse k < star1, k, If(k > star2, k + cols.Count - items.Count, -1))
+            Dim ty = If(exprs(k) Is Nothing OrElse j < 0, Nothing, ExprType(exprs(k), colTypes))
+            If ty IsNot Nothing Then ty.Name = cols(j).Name : ty.Identity = False : cols(j) = ty
+        Next
+        TokWriter.FitSizes(cols, rows)
         If assign Then
             If rows.Count > 0 Then
                 Dim r = rows(rows.Count - 1)
@@ -317,6 +339,48 @@ Partial Public Class Session
             SendRows(cols, rows)
         End If
     End Sub
+
+    ''' <summary>The T-SQL type of a select expression SQLite cannot tell: CAST/CONVERT give the named type, ISNULL its first
+    ''' argument's, SUM/MIN/MAX and + - * / their DECIMAL or MONEY operand's; Nothing lets the values decide.</summary>
+    Private Shared Function ExprType(e As List(Of Tok), colTypes As Dictionary(Of String, String)) As ColInfo
+        If e.Count = 0 Then Return Nothing
+        Dim lit = e(0).Text
+        If e.Count = 1 AndAlso e(0).Kind = TK.Num AndAlso lit.Contains(".") AndAlso Not lit.ToUpperInvariant().Contains("E") Then Return New ColInfo With {.Kind = CK.Dec, .Scale = lit.Length - lit.IndexOf(".") - 1}
+        If e(0).Kind = TK.LP AndAlso Match(e, 0) = e.Count - 1 Then Return ExprType(Rng(e, 1, e.Count - 1), colTypes)
+        Dim decl As String = Nothing, i = 2
+        If e.All(Function(x) x.Kind = TK.Dot OrElse x.IsName) AndAlso colTypes.TryGetValue(e(e.Count - 1).Text, decl) Then Return ColInfo.FromDecl("", decl)
+        If e.Count > 2 AndAlso e(0).Kind = TK.Word AndAlso e(1).Kind = TK.LP AndAlso Match(e, 1) = e.Count - 1 Then
+            Select Case e(0).Text.ToUpperInvariant()
+                Case "CAST" : i = e.FindLastIndex(Function(x) x.IsW("AS")) + 1 : Return ColInfo.FromDecl("", TypeEnc(e, i))
+                Case "CONVERT" : Return ColInfo.FromDecl("", TypeEnc(e, i))
+                Case "ISNULL" : Return ExprType(Rng(e, 2, ArgCommas(e, 1, e.Count - 1)(0)), colTypes)
+                Case "SUM", "MIN", "MAX"
+                    Dim c = ExprType(Rng(e, 2, e.Count - 1), colTypes)
+                    If c Is Nothing OrElse Not e(0).IsW("SUM") Then Return c
+                    c.Prec = 38
+                    Return If(c.Kind = CK.Dec OrElse c.Kind = CK.Money, c, Nothing)
+            End Select
+        End If
+        ' arithmetic: DECIMAL wins over MONEY; scale as SQL Server (+ - the larger, * the sum, / at least 6)
+        Dim res As ColInfo = Nothing, d = 0, st = 0, scale = 0, op = ""
+        For k = 0 To e.Count
+            If k < e.Count Then
+                If e(k).Kind = TK.LP OrElse e(k).IsW("CASE") Then d += 1
+                If e(k).Kind = TK.RP OrElse e(k).IsW("END") Then d -= 1
+                If d <> 0 OrElse e(k).Kind <> TK.Op OrElse Not "+-*/%".Contains(e(k).Text) Then Continue For
+            ElseIf st = 0 Then
+                Return Nothing
+            End If
+            Dim c = ExprType(Rng(e, st, k), colTypes)
+            If c IsNot Nothing AndAlso (c.Kind = CK.Float OrElse c.Kind >= CK.DateTime) Then Return Nothing
+            Dim s = If(c Is Nothing OrElse c.Kind < CK.Dec, 0, If(c.Kind = CK.Money, 4, c.Scale))
+            scale = If(op = "*", scale + s, If(op = "/", Math.Max(6, scale), Math.Max(scale, s)))
+            If c IsNot Nothing AndAlso (c.Kind = CK.Dec OrElse (c.Kind = CK.Money AndAlso res Is Nothing)) Then res = c
+            If k < e.Count Then op = e(k).Text : st = k + 1
+        Next
+        If res IsNot Nothing AndAlso res.Kind = CK.Dec Then res.Prec = 38 : res.Scale = Math.Min(scale, 10)
+        Return res
+    End Function
 
     Private Sub CreateFrom(target As String, cols As List(Of ColInfo))
         Dim defs = cols.Select(Function(c) Q(c.Name) & " " & c.Decl() & If(c.Kind >= CK.NVarChar AndAlso c.Kind <> CK.VarBinary, " COLLATE TSQL", ""))

@@ -4,7 +4,8 @@ Imports System.Text
 Partial Public Class Session
     Private Shared ReadOnly TextTypes As String() = {"VARCHAR", "NVARCHAR", "CHAR", "NCHAR", "TEXT", "NTEXT", "SYSNAME", "UNIQUEIDENTIFIER", "XML"}
 
-    ''' <summary>Encodes a T-SQL column type as a SQLite declared type that keeps its parameters (NVARCHAR(50) -> NVARCHAR_50).</summary>
+    ''' <summary>Encodes a T-SQL column type as a SQLite declared type that keeps its parameters (NVARCHAR(50) -> NVARCHAR_50);
+    ''' DECIMAL/NUMERIC/MONEY end in _REAL (REAL affinity) so whole amounts still compute as decimals.</summary>
     Private Shared Function TypeEnc(t As List(Of Tok), ByRef i As Integer) As String
         Dim nm = t(i).Text.ToUpperInvariant()
         i += 1
@@ -25,11 +26,12 @@ Partial Public Class Session
             Case "UNIQUEIDENTIFIER" : Return "NVARCHAR_36"
             Case "IMAGE" : Return "VARBINARY_MAX"
             Case "REAL", "FLOAT" : Return "FLOAT"
+            Case "MONEY", "SMALLMONEY" : Return nm & "_REAL"
             Case "DATETIME2", "DATETIMEOFFSET" : Return "DATETIME"
         End Select
         Select Case nm
             Case "DECIMAL", "NUMERIC"
-                Return $"{nm}_{If(args.Count > 0, args(0), "18")}_{If(args.Count > 1, args(1), "0")}"
+                Return $"{nm}_{If(args.Count > 0, args(0), "18")}_{If(args.Count > 1, args(1), "0")}_REAL"
             Case "VARCHAR", "NVARCHAR", "CHAR", "NCHAR", "VARBINARY", "BINARY"
                 Return nm & "_" & If(args.Count > 0, args(0), "1")
         End Select

@@ -5,11 +5,11 @@
 ' kept as "schema.table" names inside it). See README for the dialect it understands.
 '
 ' Usage: SqlServer --port N --data DIR [--seed FILE.sql]...
-' A seed is split on lines "GO" and run at start. A seed is skipped when the database named by
-' its first CREATE DATABASE already exists in DIR, so a restart keeps the data (delete DIR to reseed).
+' A seed is split on lines "GO" and run at start. A seed is skipped when the database named by its
+' first batch that starts with CREATE DATABASE already exists in DIR, so a restart keeps the data
+' (delete DIR to reseed); a CREATE DATABASE inside a procedure body does not count.
 Imports System.Net
 Imports System.Net.Sockets
-Imports System.Text.RegularExpressions
 Imports System.Threading
 Imports Microsoft.Data.Sqlite
 
@@ -27,15 +27,16 @@ Module Program
         Catalog.Init(data)
         For Each f In seeds
             Dim text = IO.File.ReadAllText(f)
-            Dim m = Regex.Match(text, "CREATE\s+DATABASE\s+\[?([^\]\s;]+)", RegexOptions.IgnoreCase)
-            If m.Success AndAlso Catalog.Find(m.Groups(1).Value) IsNot Nothing Then
-                Console.WriteLine($"seed {f}: database {m.Groups(1).Value} exists, skipped")
+            Dim batches = Lexer.SplitGo(text)
+            Dim cd = batches.Select(Function(b) Lexer.Lex(b)).FirstOrDefault(Function(t) t.Count > 2 AndAlso t(0).IsW("CREATE") AndAlso t(1).IsW("DATABASE"))
+            If cd IsNot Nothing AndAlso Catalog.Find(cd(2).Text) IsNot Nothing Then
+                Console.WriteLine($"seed {f}: database {cd(2).Text} exists, skipped")
                 Continue For
             End If
             Dim s As New Session(Nothing)
             s.OpenConn()
             Dim n = 0, errs = 0
-            For Each b In Lexer.SplitGo(text)
+            For Each b In batches
                 n += 1
                 s.Out = New TokWriter
                 Try

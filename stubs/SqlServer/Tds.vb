@@ -68,7 +68,8 @@ Public Class ColInfo
         Dim sz = If(Size = -1, "MAX", Size.ToString())
         Dim r As String
         Select Case Kind
-            Case CK.Dec : r = $"DECIMAL_{Prec}_{Scale}"
+            Case CK.Dec : r = $"DECIMAL_{Prec}_{Scale}_REAL"
+            Case CK.Money : r = "MONEY_REAL"
             Case CK.NVarChar, CK.VarChar, CK.NChar, CK.Char, CK.VarBinary : r = Kind.ToString().ToUpperInvariant() & "_" & sz
             Case Else : r = Kind.ToString().ToUpperInvariant()
         End Select

@@ -23,7 +23,7 @@ Partial Public Class Session
     ''' <summary>Translates tokens to SQLite text; the @variables used are collected for binding.</summary>
     Public Function Translate(toks As List(Of Tok)) As String
         Dim outer = trVars Is Nothing
-        If outer Then trVars = New HashSet(Of String)
+        If outer Then trVars = New HashSet(Of String) : trTables.Clear()
         Try
             Return Emit(Tr(toks))
         Finally
@@ -31,6 +31,8 @@ Partial Public Class Session
         End Try
     End Function
     Private lastVars As HashSet(Of String)
+    ''' <summary>The SQLite tables the last statement's translation named (DoSelect reads their column types).</summary>
+    Private trTables As New List(Of String)
 
     Private Function Sub1(toks As List(Of Tok), a As Integer, b As Integer) As Tok
         Return New Tok(TK.Raw, Emit(Tr(toks.GetRange(a, b - a))))
@@ -111,7 +113,8 @@ Partial Public Class Session
                 (prev.Kind = TK.Comma AndAlso inFrom.ContainsKey(depth) AndAlso inFrom(depth)) OrElse
                 (prev.IsW("EXISTS") AndAlso prev2 IsNot Nothing AndAlso prev2.IsW("IF")) OrElse prev.IsW("DELETE", "INSERT"))
             If isTable AndAlso (nxt Is Nothing OrElse nxt.Kind <> TK.LP OrElse prev.IsW("INTO", "TABLE")) Then
-                o.Add(New Tok(TK.Raw, ResolveTable(parts)))
+                trTables.Add(ResolveTable(parts))
+                o.Add(New Tok(TK.Raw, trTables(trTables.Count - 1)))
                 Dim wantAlias = prev.IsW("FROM", "JOIN", "UPDATE") OrElse prev.Kind = TK.Comma
                 If prev.IsW("FROM") AndAlso prev2 IsNot Nothing AndAlso prev2.IsW("DELETE") Then wantAlias = False
                 If wantAlias Then

@@ -1,0 +1,14 @@
+-- Update server: the model of DAZDOC, the documents database shared by the companies.
+CREATE DATABASE [UPDATE_DAZDOC]
+GO
+USE [UPDATE_DAZDOC]
+GO
+CREATE TABLE [dbo].[DOCUMENTOS] (
+    [D_EMPRESA] SMALLINT NOT NULL,
+    [D_DOCUMENTO] INT NOT NULL,
+    [D_NOMBRE] VARCHAR(255) NOT NULL,
+    [D_FECHA] DATETIME NOT NULL,
+    [D_RUTA] VARCHAR(255) NULL,
+    PRIMARY KEY ([D_EMPRESA], [D_DOCUMENTO])
+)
+GO

@@ -1,0 +1,420 @@
+-- Update server: the model of the system database DAZ000. The Updater copies its tables and
+-- procedures to DAZ000 (schema compare), then fills the code tables through the DAZ_UPDATE_<table>
+-- procedures (each reads #tmp<table>, the server's rows, and replaces the rows of the same key:
+-- the server's codes win, local-only codes stay; TA_USR only gets the users it lacks), reloads
+-- APOC, LETRAS and TA_PRG whole and adds the systems of TA_SIS that DAZ000 lacks.
+CREATE DATABASE [UPDATE_RENROVAN000]
+GO
+USE [UPDATE_RENROVAN000]
+GO
+CREATE SCHEMA [sue]
+GO
+-- PARAMETROS: same layout in every database (the Updater copies rows by column position).
+CREATE TABLE [dbo].[PARAMETROS] (
+    [P_GRUPO] VARCHAR(30) NOT NULL,
+    [P_CAMPO] VARCHAR(50) NOT NULL,
+    [P_VALOR] VARCHAR(255) NULL,
+    [P_DESCRIPCION] VARCHAR(255) NULL,
+    [P_TIPO] CHAR(1) NULL,
+    PRIMARY KEY ([P_GRUPO], [P_CAMPO])
+)
+GO
+INSERT INTO [dbo].[PARAMETROS] (P_GRUPO, P_CAMPO, P_VALOR, P_DESCRIPCION, P_TIPO) VALUES ('DAZ_UPDATER', 'ACTUALIZACION_EN_CURSO', 'N', 'Si hay una actualización de la base de datos ejecutandose', 'B')
+INSERT INTO [dbo].[PARAMETROS] (P_GRUPO, P_CAMPO, P_VALOR, P_DESCRIPCION, P_TIPO) VALUES ('DAZ_UPDATER', 'ES_SERVER_SUBE', 'N', 'El servidor local tiene las bases SUBE', 'L')
+INSERT INTO [dbo].[PARAMETROS] (P_GRUPO, P_CAMPO, P_VALOR, P_DESCRIPCION, P_TIPO) VALUES ('DAZ_UPDATER', 'ES_SERVER_UNIFICADO', 'N', 'El servidor SUBE tiene también las bases administrativas', 'L')
+GO
+-- Users; U_CLAVE as Miscelaneas.CodificaPswd leaves it (empty: the Updater sets the default).
+CREATE TABLE [dbo].[TA_USR] (
+    [U_USUARIO] INT NOT NULL,
+    [U_NOMBRE] VARCHAR(30) NOT NULL,
+    [U_CLAVE] VARCHAR(100) NOT NULL DEFAULT '',
+    [U_DESCRIPCION] VARCHAR(100) NULL,
+    PRIMARY KEY ([U_USUARIO])
+)
+GO
+INSERT INTO [dbo].[TA_USR] (U_USUARIO, U_NOMBRE, U_CLAVE, U_DESCRIPCION) VALUES (1, 'daz', '', 'Administrador')
+GO
+CREATE TABLE [dbo].[TA_PAISES] (
+    [P_PAIS] SMALLINT NOT NULL,
+    [P_DES] VARCHAR(50) NOT NULL,
+    PRIMARY KEY ([P_PAIS])
+)
+GO
+INSERT INTO [dbo].[TA_PAISES] (P_PAIS, P_DES) VALUES (1, 'Argentina')
+INSERT INTO [dbo].[TA_PAISES] (P_PAIS, P_DES) VALUES (2, 'Bolivia')
+INSERT INTO [dbo].[TA_PAISES] (P_PAIS, P_DES) VALUES (3, 'Brasil')
+INSERT INTO [dbo].[TA_PAISES] (P_PAIS, P_DES) VALUES (4, 'Chile')
+INSERT INTO [dbo].[TA_PAISES] (P_PAIS, P_DES) VALUES (5, 'Paraguay')
+INSERT INTO [dbo].[TA_PAISES] (P_PAIS, P_DES) VALUES (6, 'Uruguay')
+INSERT INTO [dbo].[TA_PAISES] (P_PAIS, P_DES) VALUES (7, 'Perú')
+GO
+-- Provinces; P_COD_AFIP is AFIP's jurisdiction code (F.572 / SiRADIG).
+CREATE TABLE [dbo].[TA_PCIAS] (
+    [P_PCIA] SMALLINT NOT NULL,
+    [P_DES] VARCHAR(50) NOT NULL,
+    [P_COD_AFIP] SMALLINT NOT NULL,
+    PRIMARY KEY ([P_PCIA])
+)
+GO
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (1, 'Ciudad Autónoma de Buenos Aires', 0)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (2, 'Buenos Aires', 1)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (3, 'Catamarca', 2)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (4, 'Córdoba', 3)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (5, 'Corrientes', 4)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (6, 'Entre Ríos', 5)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (7, 'Jujuy', 6)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (8, 'Mendoza', 7)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (9, 'La Rioja', 8)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (10, 'Salta', 9)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (11, 'San Juan', 10)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (12, 'San Luis', 11)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (13, 'Santa Fe', 12)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (14, 'Santiago del Estero', 13)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (15, 'Tucumán', 14)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (16, 'Chaco', 16)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (17, 'Chubut', 17)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (18, 'Formosa', 18)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (19, 'Misiones', 19)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (20, 'Neuquén', 20)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (21, 'La Pampa', 21)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (22, 'Río Negro', 22)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (23, 'Santa Cruz', 23)
+INSERT INTO [dbo].[TA_PCIAS] (P_PCIA, P_DES, P_COD_AFIP) VALUES (24, 'Tierra del Fuego', 24)
+GO
+-- Systems and their programs: a program starts only when DAZ000's TA_SIS holds its system.
+CREATE TABLE [dbo].[TA_SIS] (
+    [S_SISTEMA] VARCHAR(20) NOT NULL,
+    [S_DESCRIPCION] VARCHAR(100) NOT NULL,
+    PRIMARY KEY ([S_SISTEMA])
+)
+GO
+INSERT INTO [dbo].[TA_SIS] (S_SISTEMA, S_DESCRIPCION) VALUES ('W80_AFIP', 'Impuesto a las ganancias: SiRADIG y retenciones')
+GO
+CREATE TABLE [dbo].[TA_PRG] (
+    [P_SISTEMA] VARCHAR(20) NOT NULL,
+    [P_PROGRAMA] VARCHAR(50) NOT NULL,
+    [P_DESCRIPCION] VARCHAR(100) NOT NULL,
+    PRIMARY KEY ([P_SISTEMA], [P_PROGRAMA])
+)
+GO
+INSERT INTO [dbo].[TA_PRG] (P_SISTEMA, P_PROGRAMA, P_DESCRIPCION) VALUES ('W80_AFIP', 'AFIP.exe', 'Ganancias: SiRADIG, presentaciones y retenciones')
+GO
+-- AFIP's list of CUITs with apocryphal invoices (loaded from AFIP; empty here).
+CREATE TABLE [dbo].[APOC] (
+    [A_CUIT] VARCHAR(11) NOT NULL,
+    [A_DENOMINACION] VARCHAR(100) NULL,
+    [A_FECHA] DATETIME NULL,
+    PRIMARY KEY ([A_CUIT])
+)
+GO
+-- Invoice letters.
+CREATE TABLE [dbo].[LETRAS] (
+    [L_LETRA] CHAR(1) NOT NULL,
+    [L_DES] VARCHAR(50) NOT NULL,
+    PRIMARY KEY ([L_LETRA])
+)
+GO
+INSERT INTO [dbo].[LETRAS] (L_LETRA, L_DES) VALUES ('A', 'Factura A')
+INSERT INTO [dbo].[LETRAS] (L_LETRA, L_DES) VALUES ('B', 'Factura B')
+INSERT INTO [dbo].[LETRAS] (L_LETRA, L_DES) VALUES ('C', 'Factura C')
+INSERT INTO [dbo].[LETRAS] (L_LETRA, L_DES) VALUES ('E', 'Factura E')
+INSERT INTO [dbo].[LETRAS] (L_LETRA, L_DES) VALUES ('M', 'Factura M')
+GO
+-- Companies; each has DAZnnn, COnnn, WOnnn (nnn = E_EMPRESA, 3 digits). E_LINEA_SUBE_DB: 0, or
+-- the company whose databases it shares (then it is not updated on its own). Local rows only.
+CREATE TABLE [dbo].[EMPRESAS] (
+    [E_EMPRESA] SMALLINT NOT NULL,
+    [E_NOMBRE] VARCHAR(100) NOT NULL,
+    [E_CUIT] VARCHAR(11) NULL,
+    [E_LINEA_SUBE_DB] SMALLINT NOT NULL DEFAULT 0,
+    PRIMARY KEY ([E_EMPRESA])
+)
+GO
+-- One row per base updated by each run (UpdaterLogica.LoggearUpdate).
+CREATE TABLE [dbo].[UPDATES_LOG] (
+    [L_FECHA] DATETIME NOT NULL,
+    [L_BASE] VARCHAR(50) NOT NULL,
+    [L_CORRECTO] BIT NOT NULL,
+    [L_MENSAJE] VARCHAR(MAX) NULL,
+    [L_SCRIPT] VARCHAR(MAX) NULL
+)
+GO
+-- Every day of the range the Updater passes to DAZ_UPDATE_FECHAS.
+CREATE TABLE [dbo].[TA_FECHAS] (
+    [F_FECHA] DATETIME NOT NULL,
+    PRIMARY KEY ([F_FECHA])
+)
+GO
+-- Income tax tables by year (amounts as published each year; none loaded here).
+CREATE TABLE [sue].[G4TA_DEDUGENERAL] (
+    [D_ANIO] SMALLINT NOT NULL,
+    [D_DEDUCCION] SMALLINT NOT NULL,
+    [D_DES] VARCHAR(100) NOT NULL,
+    [D_IMPORTE] MONEY NOT NULL DEFAULT 0,
+    PRIMARY KEY ([D_ANIO], [D_DEDUCCION])
+)
+GO
+CREATE TABLE [sue].[G4TA_ESCALA] (
+    [E_ANIO] SMALLINT NOT NULL,
+    [E_TRAMO] SMALLINT NOT NULL,
+    [E_DESDE] MONEY NOT NULL,
+    [E_HASTA] MONEY NOT NULL,
+    [E_FIJO] MONEY NOT NULL,
+    [E_PORCENTAJE] DECIMAL(5,2) NOT NULL,
+    PRIMARY KEY ([E_ANIO], [E_TRAMO])
+)
+GO
+-- SiRADIG code lists (sample rows for tries; the official lists replace them).
+CREATE TABLE [sue].[GAN_CODPERPAGOS] (
+    [P_CODIGO] SMALLINT NOT NULL,
+    [P_DES] VARCHAR(150) NOT NULL,
+    PRIMARY KEY ([P_CODIGO])
+)
+GO
+INSERT INTO [sue].[GAN_CODPERPAGOS] (P_CODIGO, P_DES) VALUES (1, 'Impuesto sobre los créditos y débitos en cuenta bancaria')
+INSERT INTO [sue].[GAN_CODPERPAGOS] (P_CODIGO, P_DES) VALUES (2, 'Percepciones / retenciones aduaneras')
+INSERT INTO [sue].[GAN_CODPERPAGOS] (P_CODIGO, P_DES) VALUES (3, 'Percepciones por compras en el exterior')
+GO
+CREATE TABLE [sue].[GAN_CODMOTIVO] (
+    [M_CODIGO] SMALLINT NOT NULL,
+    [M_DES] VARCHAR(150) NOT NULL,
+    PRIMARY KEY ([M_CODIGO])
+)
+GO
+INSERT INTO [sue].[GAN_CODMOTIVO] (M_CODIGO, M_DES) VALUES (1, 'Alta')
+INSERT INTO [sue].[GAN_CODMOTIVO] (M_CODIGO, M_DES) VALUES (2, 'Modificación')
+INSERT INTO [sue].[GAN_CODMOTIVO] (M_CODIGO, M_DES) VALUES (3, 'Baja')
+GO
+CREATE TABLE [sue].[GAN_CODTARJETA] (
+    [T_CODIGO] SMALLINT NOT NULL,
+    [T_DES] VARCHAR(150) NOT NULL,
+    PRIMARY KEY ([T_CODIGO])
+)
+GO
+INSERT INTO [sue].[GAN_CODTARJETA] (T_CODIGO, T_DES) VALUES (1, 'Tarjeta de crédito')
+INSERT INTO [sue].[GAN_CODTARJETA] (T_CODIGO, T_DES) VALUES (2, 'Tarjeta de débito')
+GO
+-- Procedures the Updater runs on DAZ000 (TraerInfo: after it fills #tmp<table> on the same
+-- connection and transaction).
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_TA_USR]
+AS
+BEGIN
+    INSERT INTO [dbo].[TA_USR] SELECT * FROM [#tmpTA_USR] WHERE U_USUARIO NOT IN (SELECT U_USUARIO FROM [dbo].[TA_USR])
+END
+GO
+-- One user per name: the lowest U_USUARIO stays.
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_TA_USR_UNICO]
+AS
+BEGIN
+    DELETE FROM [dbo].[TA_USR] WHERE U_USUARIO NOT IN (SELECT MIN(U_USUARIO) FROM [dbo].[TA_USR] GROUP BY U_NOMBRE)
+END
+GO
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_TA_PAISES]
+AS
+BEGIN
+    DELETE FROM [dbo].[TA_PAISES] WHERE P_PAIS IN (SELECT P_PAIS FROM [#tmpTA_PAISES])
+    INSERT INTO [dbo].[TA_PAISES] SELECT * FROM [#tmpTA_PAISES]
+END
+GO
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_TA_PCIAS]
+AS
+BEGIN
+    DELETE FROM [dbo].[TA_PCIAS] WHERE P_PCIA IN (SELECT P_PCIA FROM [#tmpTA_PCIAS])
+    INSERT INTO [dbo].[TA_PCIAS] SELECT * FROM [#tmpTA_PCIAS]
+END
+GO
+-- The yearly tables: the server's years replace the local ones.
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_G4TA_DEDUGENERAL]
+AS
+BEGIN
+    DELETE FROM [sue].[G4TA_DEDUGENERAL] WHERE D_ANIO IN (SELECT D_ANIO FROM [#tmpG4TA_DEDUGENERAL])
+    INSERT INTO [sue].[G4TA_DEDUGENERAL] SELECT * FROM [#tmpG4TA_DEDUGENERAL]
+END
+GO
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_G4TA_ESCALA]
+AS
+BEGIN
+    DELETE FROM [sue].[G4TA_ESCALA] WHERE E_ANIO IN (SELECT E_ANIO FROM [#tmpG4TA_ESCALA])
+    INSERT INTO [sue].[G4TA_ESCALA] SELECT * FROM [#tmpG4TA_ESCALA]
+END
+GO
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_GAN_CODPERPAGOS]
+AS
+BEGIN
+    DELETE FROM [sue].[GAN_CODPERPAGOS] WHERE P_CODIGO IN (SELECT P_CODIGO FROM [#tmpGAN_CODPERPAGOS])
+    INSERT INTO [sue].[GAN_CODPERPAGOS] SELECT * FROM [#tmpGAN_CODPERPAGOS]
+END
+GO
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_GAN_CODMOTIVO]
+AS
+BEGIN
+    DELETE FROM [sue].[GAN_CODMOTIVO] WHERE M_CODIGO IN (SELECT M_CODIGO FROM [#tmpGAN_CODMOTIVO])
+    INSERT INTO [sue].[GAN_CODMOTIVO] SELECT * FROM [#tmpGAN_CODMOTIVO]
+END
+GO
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_GAN_CODTARJETA]
+AS
+BEGIN
+    DELETE FROM [sue].[GAN_CODTARJETA] WHERE T_CODIGO IN (SELECT T_CODIGO FROM [#tmpGAN_CODTARJETA])
+    INSERT INTO [sue].[GAN_CODTARJETA] SELECT * FROM [#tmpGAN_CODTARJETA]
+END
+GO
+-- Creates DAZDOC when the server lacks it (run outside any transaction).
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_CREATE_DAZDOC]
+AS
+BEGIN
+    IF NOT EXISTS (SELECT * FROM master.dbo.sysdatabases WHERE name = 'DAZDOC') CREATE DATABASE [DAZDOC]
+END
+GO
+-- Fills TA_FECHAS with every day from @desde to @hasta: when @hasta is missing the table is
+-- rebuilt by doubling (each INSERT copies the rows so far @n days later), 13 times = 8192 days.
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_FECHAS] @desde DATETIME, @hasta DATETIME
+AS
+BEGIN
+    DECLARE @n INT
+    DELETE FROM [dbo].[TA_FECHAS] WHERE F_FECHA < @desde OR F_FECHA > @hasta
+    IF NOT EXISTS (SELECT * FROM [dbo].[TA_FECHAS] WHERE F_FECHA = @hasta)
+    BEGIN
+        DELETE FROM [dbo].[TA_FECHAS]
+        INSERT INTO [dbo].[TA_FECHAS] (F_FECHA) VALUES (@desde)
+        SELECT @n = COUNT(*) FROM [dbo].[TA_FECHAS]
+        INSERT INTO [dbo].[TA_FECHAS] (F_FECHA) SELECT DATEADD(day, @n, F_FECHA) FROM [dbo].[TA_FECHAS] WHERE DATEADD(day, @n, F_FECHA) <= @hasta
+        SELECT @n = COUNT(*) FROM [dbo].[TA_FECHAS]
+        INSERT INTO [dbo].[TA_FECHAS] (F_FECHA) SELECT DATEADD(day, @n, F_FECHA) FROM [dbo].[TA_FECHAS] WHERE DATEADD(day, @n, F_FECHA) <= @hasta
+        SELECT @n = COUNT(*) FROM [dbo].[TA_FECHAS]
+        INSERT INTO [dbo].[TA_FECHAS] (F_FECHA) SELECT DATEADD(day, @n, F_FECHA) FROM [dbo].[TA_FECHAS] WHERE DATEADD(day, @n, F_FECHA) <= @hasta
+        SELECT @n = COUNT(*) FROM [dbo].[TA_FECHAS]
+        INSERT INTO [dbo].[TA_FECHAS] (F_FECHA) SELECT DATEADD(day, @n, F_FECHA) FROM [dbo].[TA_FECHAS] WHERE DATEADD(day, @n, F_FECHA) <= @hasta
+        SELECT @n = COUNT(*) FROM [dbo].[TA_FECHAS]
+        INSERT INTO [dbo].[TA_FECHAS] (F_FECHA) SELECT DATEADD(day, @n, F_FECHA) FROM [dbo].[TA_FECHAS] WHERE DATEADD(day, @n, F_FECHA) <= @hasta
+        SELECT @n = COUNT(*) FROM [dbo].[TA_FECHAS]
+        INSERT INTO [dbo].[TA_FECHAS] (F_FECHA) SELECT DATEADD(day, @n, F_FECHA) FROM [dbo].[TA_FECHAS] WHERE DATEADD(day, @n, F_FECHA) <= @hasta
+        SELECT @n = COUNT(*) FROM [dbo].[TA_FECHAS]
+        INSERT INTO [dbo].[TA_FECHAS] (F_FECHA) SELECT DATEADD(day, @n, F_FECHA) FROM [dbo].[TA_FECHAS] WHERE DATEADD(day, @n, F_FECHA) <= @hasta
+        SELECT @n = COUNT(*) FROM [dbo].[TA_FECHAS]
+        INSERT INTO [dbo].[TA_FECHAS] (F_FECHA) SELECT DATEADD(day, @n, F_FECHA) FROM [dbo].[TA_FECHAS] WHERE DATEADD(day, @n, F_FECHA) <= @hasta
+        SELECT @n = COUNT(*) FROM [dbo].[TA_FECHAS]
+        INSERT INTO [dbo].[TA_FECHAS] (F_FECHA) SELECT DATEADD(day, @n, F_FECHA) FROM [dbo].[TA_FECHAS] WHERE DATEADD(day, @n, F_FECHA) <= @hasta
+        SELECT @n = COUNT(*) FROM [dbo].[TA_FECHAS]
+        INSERT INTO [dbo].[TA_FECHAS] (F_FECHA) SELECT DATEADD(day, @n, F_FECHA) FROM [dbo].[TA_FECHAS] WHERE DATEADD(day, @n, F_FECHA) <= @hasta
+        SELECT @n = COUNT(*) FROM [dbo].[TA_FECHAS]
+        INSERT INTO [dbo].[TA_FECHAS] (F_FECHA) SELECT DATEADD(day, @n, F_FECHA) FROM [dbo].[TA_FECHAS] WHERE DATEADD(day, @n, F_FECHA) <= @hasta
+        SELECT @n = COUNT(*) FROM [dbo].[TA_FECHAS]
+        INSERT INTO [dbo].[TA_FECHAS] (F_FECHA) SELECT DATEADD(day, @n, F_FECHA) FROM [dbo].[TA_FECHAS] WHERE DATEADD(day, @n, F_FECHA) <= @hasta
+        SELECT @n = COUNT(*) FROM [dbo].[TA_FECHAS]
+        INSERT INTO [dbo].[TA_FECHAS] (F_FECHA) SELECT DATEADD(day, @n, F_FECHA) FROM [dbo].[TA_FECHAS] WHERE DATEADD(day, @n, F_FECHA) <= @hasta
+    END
+END
+GO
+-- AFIP code tables (sue)
+-- GAN_CODTIPODOC, GAN_CODPARENTESCO, GAN_CODDEDUC, GAN_CODAJUSTE, GAN_CODADICIONALES: tables, rows
+-- and DAZ_UPDATE_<table> procedures, following the pattern above.
+-- Code types follow the screens that select them: SMALLINT (Short) for document types,
+-- relationships and additional data, INT (Integer) for deduction and adjustment types.
+CREATE TABLE [sue].[GAN_CODTIPODOC] (
+    [T_TIPO_DOC] SMALLINT NOT NULL,
+    [T_DES] VARCHAR(60) NOT NULL,
+    PRIMARY KEY ([T_TIPO_DOC])
+)
+GO
+INSERT INTO [sue].[GAN_CODTIPODOC] (T_TIPO_DOC, T_DES) VALUES (80, 'CUIT')
+INSERT INTO [sue].[GAN_CODTIPODOC] (T_TIPO_DOC, T_DES) VALUES (86, 'CUIL')
+INSERT INTO [sue].[GAN_CODTIPODOC] (T_TIPO_DOC, T_DES) VALUES (87, 'CDI')
+INSERT INTO [sue].[GAN_CODTIPODOC] (T_TIPO_DOC, T_DES) VALUES (89, 'LE')
+INSERT INTO [sue].[GAN_CODTIPODOC] (T_TIPO_DOC, T_DES) VALUES (90, 'LC')
+INSERT INTO [sue].[GAN_CODTIPODOC] (T_TIPO_DOC, T_DES) VALUES (91, 'CI extranjera')
+INSERT INTO [sue].[GAN_CODTIPODOC] (T_TIPO_DOC, T_DES) VALUES (94, 'Pasaporte')
+INSERT INTO [sue].[GAN_CODTIPODOC] (T_TIPO_DOC, T_DES) VALUES (96, 'DNI')
+GO
+CREATE TABLE [sue].[GAN_CODPARENTESCO] (
+    [P_PARENTESCO] SMALLINT NOT NULL,
+    [P_DES] VARCHAR(100) NOT NULL,
+    PRIMARY KEY ([P_PARENTESCO])
+)
+GO
+INSERT INTO [sue].[GAN_CODPARENTESCO] (P_PARENTESCO, P_DES) VALUES (1, 'Cónyuge')
+INSERT INTO [sue].[GAN_CODPARENTESCO] (P_PARENTESCO, P_DES) VALUES (3, 'Hijo/a menor de 18 años')
+INSERT INTO [sue].[GAN_CODPARENTESCO] (P_PARENTESCO, P_DES) VALUES (30, 'Hijastro/a menor de 18 años')
+INSERT INTO [sue].[GAN_CODPARENTESCO] (P_PARENTESCO, P_DES) VALUES (31, 'Hijo/a incapacitado/a para el trabajo')
+INSERT INTO [sue].[GAN_CODPARENTESCO] (P_PARENTESCO, P_DES) VALUES (32, 'Hijastro/a incapacitado/a para el trabajo')
+INSERT INTO [sue].[GAN_CODPARENTESCO] (P_PARENTESCO, P_DES) VALUES (51, 'Unión convivencial')
+GO
+CREATE TABLE [sue].[GAN_CODDEDUC] (
+    [D_DEDUCCION] INT NOT NULL,
+    [D_DES] VARCHAR(150) NOT NULL,
+    PRIMARY KEY ([D_DEDUCCION])
+)
+GO
+INSERT INTO [sue].[GAN_CODDEDUC] (D_DEDUCCION, D_DES) VALUES (1, 'Cuotas médico asistenciales')
+INSERT INTO [sue].[GAN_CODDEDUC] (D_DEDUCCION, D_DES) VALUES (2, 'Primas de seguro para el caso de muerte')
+INSERT INTO [sue].[GAN_CODDEDUC] (D_DEDUCCION, D_DES) VALUES (3, 'Donaciones')
+INSERT INTO [sue].[GAN_CODDEDUC] (D_DEDUCCION, D_DES) VALUES (4, 'Intereses de préstamos hipotecarios')
+INSERT INTO [sue].[GAN_CODDEDUC] (D_DEDUCCION, D_DES) VALUES (5, 'Gastos de sepelio')
+INSERT INTO [sue].[GAN_CODDEDUC] (D_DEDUCCION, D_DES) VALUES (7, 'Gastos médicos y paramédicos')
+INSERT INTO [sue].[GAN_CODDEDUC] (D_DEDUCCION, D_DES) VALUES (8, 'Deducción del personal doméstico')
+INSERT INTO [sue].[GAN_CODDEDUC] (D_DEDUCCION, D_DES) VALUES (9, 'Aportes a sociedades de garantía recíproca')
+INSERT INTO [sue].[GAN_CODDEDUC] (D_DEDUCCION, D_DES) VALUES (10, 'Vehículos de corredores y viajantes de comercio')
+INSERT INTO [sue].[GAN_CODDEDUC] (D_DEDUCCION, D_DES) VALUES (22, 'Alquiler de inmuebles destinados a casa habitación')
+INSERT INTO [sue].[GAN_CODDEDUC] (D_DEDUCCION, D_DES) VALUES (32, 'Gastos de educación')
+INSERT INTO [sue].[GAN_CODDEDUC] (D_DEDUCCION, D_DES) VALUES (99, 'Otras deducciones')
+GO
+CREATE TABLE [sue].[GAN_CODAJUSTE] (
+    [A_AJUSTE] INT NOT NULL,
+    [A_DES] VARCHAR(150) NOT NULL,
+    PRIMARY KEY ([A_AJUSTE])
+)
+GO
+INSERT INTO [sue].[GAN_CODAJUSTE] (A_AJUSTE, A_DES) VALUES (1, 'Reintegro de aportes de obra social')
+INSERT INTO [sue].[GAN_CODAJUSTE] (A_AJUSTE, A_DES) VALUES (2, 'Reintegro de aportes jubilatorios')
+INSERT INTO [sue].[GAN_CODAJUSTE] (A_AJUSTE, A_DES) VALUES (3, 'Reintegro de aportes sindicales')
+INSERT INTO [sue].[GAN_CODAJUSTE] (A_AJUSTE, A_DES) VALUES (4, 'Ajuste de remuneraciones gravadas de períodos anteriores')
+INSERT INTO [sue].[GAN_CODAJUSTE] (A_AJUSTE, A_DES) VALUES (5, 'Ajuste de remuneraciones exentas de períodos anteriores')
+GO
+-- Additional data: A_ADICIONAL is the item's name in the SiRADIG file (datoAdicional nombre),
+-- A_ANIO the year whose SAC exemption it declares.
+CREATE TABLE [sue].[GAN_CODADICIONALES] (
+    [A_ADICIONAL_COD] SMALLINT NOT NULL,
+    [A_ADICIONAL] VARCHAR(100) NOT NULL,
+    [A_ANIO] SMALLINT NOT NULL,
+    PRIMARY KEY ([A_ADICIONAL_COD])
+)
+GO
+INSERT INTO [sue].[GAN_CODADICIONALES] (A_ADICIONAL_COD, A_ADICIONAL, A_ANIO) VALUES (1, 'exencionSAC2021', 2021)
+INSERT INTO [sue].[GAN_CODADICIONALES] (A_ADICIONAL_COD, A_ADICIONAL, A_ANIO) VALUES (2, 'exencionSAC2022', 2022)
+INSERT INTO [sue].[GAN_CODADICIONALES] (A_ADICIONAL_COD, A_ADICIONAL, A_ANIO) VALUES (3, 'exencionSAC2023', 2023)
+GO
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_GAN_CODTIPODOC]
+AS
+BEGIN
+    DELETE FROM [sue].[GAN_CODTIPODOC] WHERE T_TIPO_DOC IN (SELECT T_TIPO_DOC FROM [#tmpGAN_CODTIPODOC])
+    INSERT INTO [sue].[GAN_CODTIPODOC] SELECT * FROM [#tmpGAN_CODTIPODOC]
+END
+GO
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_GAN_CODPARENTESCO]
+AS
+BEGIN
+    DELETE FROM [sue].[GAN_CODPARENTESCO] WHERE P_PARENTESCO IN (SELECT P_PARENTESCO FROM [#tmpGAN_CODPARENTESCO])
+    INSERT INTO [sue].[GAN_CODPARENTESCO] SELECT * FROM [#tmpGAN_CODPARENTESCO]
+END
+GO
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_GAN_CODDEDUC]
+AS
+BEGIN
+    DELETE FROM [sue].[GAN_CODDEDUC] WHERE D_DEDUCCION IN (SELECT D_DEDUCCION FROM [#tmpGAN_CODDEDUC])
+    INSERT INTO [sue].[GAN_CODDEDUC] SELECT * FROM [#tmpGAN_CODDEDUC]
+END
+GO
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_GAN_CODAJUSTE]
+AS
+BEGIN
+    DELETE FROM [sue].[GAN_CODAJUSTE] WHERE A_AJUSTE IN (SELECT A_AJUSTE FROM [#tmpGAN_CODAJUSTE])
+    INSERT INTO [sue].[GAN_CODAJUSTE] SELECT * FROM [#tmpGAN_CODAJUSTE]
+END
+GO
+CREATE PROCEDURE [dbo].[DAZ_UPDATE_GAN_CODADICIONALES]
+AS
+BEGIN
+    DELETE FROM [sue].[GAN_CODADICIONALES] WHERE A_ADICIONAL_COD IN (SELECT A_ADICIONAL_COD FROM [#tmpGAN_CODADICIONALES])
+    INSERT INTO [sue].[GAN_CODADICIONALES] SELECT * FROM [#tmpGAN_CODADICIONALES]
+END
+GO

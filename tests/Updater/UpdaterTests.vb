@@ -1,0 +1,129 @@
+''' <summary>
+''' Updater.exe run as a new user would, against a fresh local server each test.
+''' </summary>
+<Collection("Updater")>
+Public Class UpdaterTests
+    Private Function Valor(local As UpdaterLocal, base As String, sql As String) As Object
+        Return local.Tabla(base, sql).Rows(0)(0)
+    End Function
+
+    <Fact>
+    Public Sub Opciones()
+        Using local As New UpdaterLocal
+            Assert.Equal(0, local.Correr("-h"))
+            Assert.Equal(30, local.Correr("-x"))
+            Assert.Equal(255, local.Correr("-daz"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrimeraCorridaCreaDAZ000()
+        Using local As New UpdaterLocal
+            Assert.Equal(0, local.Correr(""))
+            Assert.Equal("N", Valor(local, "DAZ000", "SELECT P_VALOR FROM PARAMETROS WHERE P_CAMPO = 'ACTUALIZACION_EN_CURSO'"))
+            Assert.Equal(24, CInt(Valor(local, "DAZ000", "SELECT COUNT(*) FROM TA_PCIAS")))
+            Assert.Equal(1, CInt(Valor(local, "DAZ000", "SELECT COUNT(*) FROM TA_SIS WHERE S_SISTEMA = 'W80_AFIP'")))
+            Assert.Equal(1, CInt(Valor(local, "DAZ000", "SELECT COUNT(*) FROM TA_PRG")))
+            Assert.Equal(4383, CInt(Valor(local, "DAZ000", "SELECT COUNT(*) FROM TA_FECHAS")))
+            Assert.Equal("<DEFAULT_PASSWORD>", New WINDAZ4.Miscelaneas().DecodificaPswd(CStr(Valor(local, "DAZ000", "SELECT U_CLAVE FROM TA_USR WHERE U_NOMBRE = 'daz'"))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EmpresaActualizaSusBases()
+        Using local As New UpdaterLocal
+            Assert.Equal(0, local.Correr(""))
+            Assert.Equal(255, local.Correr("", "N" & vbLf))
+            local.AgregarEmpresa(1)
+            Assert.Equal(0, local.Correr(""))
+            Assert.Equal("N", Valor(local, "DAZ001", "SELECT P_VALOR FROM PARAMETROS WHERE P_CAMPO = 'ACTUALIZACION_EN_CURSO'"))
+            Assert.Equal(1, CInt(Valor(local, "CO001", "SELECT COUNT(*) FROM INFORMATION_SCHEMA.ROUTINES WHERE ROUTINE_NAME = 'DAZ_CO_EMPRESA'")))
+            Assert.Equal(1, CInt(Valor(local, "WO001", "SELECT COUNT(*) FROM INFORMATION_SCHEMA.ROUTINES WHERE ROUTINE_NAME = 'DAZ_PERIODO'")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TerceraCorridaNoCambiaNada()
+        Using local As New UpdaterLocal
+            local.Correr("")
+            local.AgregarEmpresa(1)
+            local.Correr("")
+            Dim antes As Integer = CInt(Valor(local, "DAZ000", "SELECT COUNT(*) FROM UPDATES_LOG"))
+            Assert.Equal(0, local.Correr(""))
+            Dim scripts As DataTable = local.Tabla("DAZ000", "SELECT L_SCRIPT FROM UPDATES_LOG")
+            Assert.True(scripts.Rows.Count > antes)
+            Assert.All(scripts.Rows.Cast(Of DataRow).Skip(antes), Sub(r) Assert.Equal("", CStr(r(0))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Solo0NoTocaLasEmpresas()
+        Using local As New UpdaterLocal
+            local.Correr("")
+            local.AgregarEmpresa(1)
+            Assert.Equal(0, local.Correr("-solo0"))
+            Assert.Equal(0, local.Tabla("DAZ001", "SELECT * FROM INFORMATION_SCHEMA.TABLES").Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DazSoloActualizaEsaEmpresa()
+        Using local As New UpdaterLocal
+            local.Correr("")
+            local.AgregarEmpresa(1)
+            Assert.Equal(0, local.Correr("-daz 1"))
+            Assert.Equal("N", Valor(local, "DAZ001", "SELECT P_VALOR FROM PARAMETROS WHERE P_CAMPO = 'ACTUALIZACION_EN_CURSO'"))
+            Assert.Equal(0, local.Tabla("CO001", "SELECT * FROM INFORMATION_SCHEMA.ROUTINES").Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BaseObligatoriaFaltante()
+        Using local As New UpdaterLocal
+            local.Correr("")
+            local.AgregarEmpresa(1)
+            local.AgregarEmpresa(2)
+            Assert.Equal(12, local.Correr(""))
+            Assert.Equal(0, local.Tabla("DAZ001", "SELECT * FROM INFORMATION_SCHEMA.TABLES").Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ParametrosSoloSeAgregan()
+        Using local As New UpdaterLocal
+            local.Correr("")
+            local.Ejecutar("DAZ000", "UPDATE PARAMETROS SET P_DESCRIPCION = 'local' WHERE P_CAMPO = 'ES_SERVER_UNIFICADO'; " &
+                           "DELETE FROM PARAMETROS WHERE P_CAMPO = 'ES_SERVER_SUBE'; INSERT INTO PARAMETROS VALUES ('LOCAL', 'PROPIO', 'S', 'local', 'C')")
+            Assert.Equal(0, local.Correr("-solo0"))
+            Assert.Equal("local", Valor(local, "DAZ000", "SELECT P_DESCRIPCION FROM PARAMETROS WHERE P_CAMPO = 'ES_SERVER_UNIFICADO'"))
+            Assert.Equal(1, CInt(Valor(local, "DAZ000", "SELECT COUNT(*) FROM PARAMETROS WHERE P_CAMPO = 'ES_SERVER_SUBE'")))
+            Assert.Equal(1, CInt(Valor(local, "DAZ000", "SELECT COUNT(*) FROM PARAMETROS WHERE P_CAMPO = 'PROPIO'")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SistemasSoloSeAgregan()
+        Using local As New UpdaterLocal
+            local.Correr("")
+            local.Ejecutar("DAZ000", "UPDATE TA_SIS SET S_DESCRIPCION = 'local'; INSERT INTO TA_SIS VALUES ('W99_LOCAL', 'local')")
+            Assert.Equal(0, local.Correr("-solo0"))
+            Assert.Equal("local", Valor(local, "DAZ000", "SELECT S_DESCRIPCION FROM TA_SIS WHERE S_SISTEMA = 'W80_AFIP'"))
+            Assert.Equal(2, CInt(Valor(local, "DAZ000", "SELECT COUNT(*) FROM TA_SIS")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ScriptFallidoSeDeshace()
+        Using local As New UpdaterLocal, cn As SqlConnection = local.Abrir("DAZ000")
+            Dim oUpt As New WINDAZ4.Updater.UpdaterLogica
+            oUpt.InicializarC(cn)
+            Dim trans As SqlTransaction = oUpt.EmpezarTransaccion(IsolationLevel.ReadCommitted)
+            Dim tabla As String = "CREATE TABLE [dbo].[T] ([A] INT NOT NULL)" & vbCrLf & "GO" & vbCrLf
+            Assert.False(oUpt.EjecutarUpdate("USE [DAZ001]" & vbCrLf & "GO" & vbCrLf & tabla & tabla, trans))
+            Assert.Equal("CREATE TABLE [dbo].[T] ([A] INT NOT NULL)", oUpt.UltimoScript)
+            Assert.Equal("DAZ000", cn.Database)
+            oUpt.CancelarTransaccion(trans)
+            Assert.Equal(0, local.Tabla("DAZ001", "SELECT * FROM INFORMATION_SCHEMA.TABLES").Rows.Count)
+        End Using
+    End Sub
+End Class
