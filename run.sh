@@ -4,12 +4,16 @@
 #   bash run.sh test             builds, then runs the tests under Mono and Xvfb
 #   bash run.sh servers          starts the SQL Server stand-ins: local (127.0.0.1,14330) and
 #                                update server (updates.example,14321, seeded from sql/)
-#   bash run.sh afip [N] [user]  starts AFIP under Xvfb for company N (default 1)
+#   bash run.sh afip [N] [user]  starts AFIP for company N (default 1)
 #   bash run.sh updater [opts]   runs the Updater
+# Forms open on $DISPLAY, or under Xvfb where there is none.
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 DATA=${DATA:-$PWD/.data}
+
+# Forms need a display: the session's own, or else a virtual one (Xvfb).
+x() { if [ -n "${DISPLAY:-}" ]; then "$@"; else xvfb-run -a "$@"; fi; }
 
 build() { dotnet build all.sln -nologo -v q -clp:ErrorsOnly; }
 
@@ -33,7 +37,7 @@ case "${1:-}" in
     server 14330 "$DATA/local" stubs/SqlServer/local.sql
     [ -f bin/DAZ001.dat ] || printf 'Servidor=127.0.0.1,14330\nUsuario=sa\nPassword=sa\n' > bin/DAZ001.dat
     echo "servers running; configuration bin/DAZ001.dat" ;;
-  afip) shift; LANG=es_AR.UTF-8 xvfb-run -a mono bin/AFIP.exe "$@" ;;
-  updater) shift; mono bin/Updater.exe "$@" ;;
+  afip) shift; LANG=es_AR.UTF-8 x mono bin/AFIP.exe "$@" ;;
+  updater) shift; x mono bin/Updater.exe "$@" ;;
   *) sed -n '2,9p' "$0"; exit 2 ;;
 esac

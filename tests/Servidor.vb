@@ -14,7 +14,7 @@ Public Class Servidor
     Public Shared ReadOnly Raiz As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Servidor).Assembly.Location), ".."))
     Public Const Puerto As Integer = 14390
     Public ReadOnly Datos As String = Path.Combine(Path.GetTempPath(), "tests-sql-" & Guid.NewGuid.ToString("N"))
-    Private ReadOnly procesos As New List(Of Process)
+    Private ReadOnly proceso As Process
 
     Public Sub New()
         Directory.CreateDirectory(Datos)
@@ -26,7 +26,7 @@ Public Class Servidor
         Next
         Dim archivo As String = Path.Combine(Datos, "seed.sql")
         File.WriteAllText(archivo, seed.ToString)
-        Iniciar(Puerto, Path.Combine(Datos, "local"), {archivo})
+        proceso = Iniciar(Puerto, Path.Combine(Datos, "local"), {archivo})
         WINDAZ4.GlobalVars.servidorSQL = "127.0.0.1," & Puerto
         WINDAZ4.GlobalVars.usuarioSQL = "sa"
         WINDAZ4.GlobalVars.passwordSQL = "sa"
@@ -34,17 +34,17 @@ Public Class Servidor
     End Sub
 
     ''' <summary>
-    ''' Starts one stand-in and waits until its port answers.
+    ''' Starts a stand-in on puerto with its data in datos and waits until it answers.
     ''' </summary>
-    Public Sub Iniciar(puerto As Integer, carpeta As String, seeds As IEnumerable(Of String))
-        Dim args As String = $"""{Path.Combine(Raiz, "bin", "SqlServer", "SqlServer.dll")}"" --port {puerto} --data ""{carpeta}""" &
+    Public Shared Function Iniciar(puerto As Integer, datos As String, seeds As IEnumerable(Of String)) As Process
+        Dim args As String = $"""{Path.Combine(Raiz, "bin", "SqlServer", "SqlServer.dll")}"" --port {puerto} --data ""{datos}""" &
             String.Concat(seeds.Select(Function(s) $" --seed ""{s}"""))
         Dim p As Process = Process.Start(New ProcessStartInfo("dotnet", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        procesos.Add(p)
+        p.BeginOutputReadLine()
         For i As Integer = 1 To 600
             Try
                 Using c As New TcpClient("127.0.0.1", puerto)
-                    Return
+                    Return p
                 End Using
             Catch ex As SocketException
                 If p.HasExited Then Throw New InvalidOperationException("El servidor SQL no arrancó")
@@ -52,7 +52,7 @@ Public Class Servidor
             End Try
         Next
         Throw New TimeoutException("El servidor SQL no responde")
-    End Sub
+    End Function
 
     ''' <summary>
     ''' An open connection to base on the local stand-in.
@@ -65,9 +65,9 @@ Public Class Servidor
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each p As Process In procesos
-            If Not p.HasExited Then p.Kill()
-        Next
+        If Not proceso.HasExited Then proceso.Kill()
+        proceso.WaitForExit()
+        Directory.Delete(Datos, True)
     End Sub
 End Class
 

@@ -524,6 +524,7 @@ Module Updater
                     ' one is skipped with a warning.
                     If update.Obligatorio Then
                         Console.ErrorAuto(String.Format("No existe la base de datos {0}. Por favor creela para continuar", update.Base))
+                        oUpt.CancelarTransaccion(trans)
                         Environment.ExitCode = 12
                         Return
                     Else

@@ -14,29 +14,8 @@ Public Class UpdaterEntorno
     Private ReadOnly datos As String = Path.Combine(Path.GetTempPath(), "updater-sql-" & Guid.NewGuid.ToString("N"))
 
     Public Sub New()
-        actualizacion = Iniciar(14321, datos, Directory.GetFiles(Path.Combine(Servidor.Raiz, "sql"), "*.sql"))
+        actualizacion = Servidor.Iniciar(14321, datos, Directory.GetFiles(Path.Combine(Servidor.Raiz, "sql"), "*.sql"))
     End Sub
-
-    ''' <summary>
-    ''' Starts a stand-in on puerto with its data in datos and waits until it answers.
-    ''' </summary>
-    Public Shared Function Iniciar(puerto As Integer, datos As String, seeds As IEnumerable(Of String)) As Process
-        Dim args As String = $"""{Path.Combine(Servidor.Raiz, "bin", "SqlServer", "SqlServer.dll")}"" --port {puerto} --data ""{datos}""" &
-            String.Concat(seeds.Select(Function(s) $" --seed ""{s}"""))
-        Dim p As Process = Process.Start(New ProcessStartInfo("dotnet", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        p.BeginOutputReadLine()
-        For i As Integer = 1 To 600
-            Try
-                Using c As New TcpClient("127.0.0.1", puerto)
-                    Return p
-                End Using
-            Catch ex As SocketException
-                If p.HasExited Then Throw New InvalidOperationException("El servidor SQL no arrancó")
-                Threading.Thread.Sleep(100)
-            End Try
-        Next
-        Throw New TimeoutException("El servidor SQL no responde")
-    End Function
 
     ''' <summary>
     ''' Stops the stand-in and removes its folder.
@@ -71,7 +50,7 @@ Public Class UpdaterLocal
         Puerto = CType(libre.LocalEndpoint, IPEndPoint).Port
         libre.Stop()
         Directory.CreateDirectory(Carpeta)
-        proceso = UpdaterEntorno.Iniciar(Puerto, Path.Combine(Carpeta, "datos"), {Path.Combine(Servidor.Raiz, "stubs", "SqlServer", "local.sql")})
+        proceso = Servidor.Iniciar(Puerto, Path.Combine(Carpeta, "datos"), {Path.Combine(Servidor.Raiz, "stubs", "SqlServer", "local.sql")})
         For Each archivo In {"Updater.exe", "Updater.exe.config", "WINDAZ4.dll", "DBDiff.dll", "NLog.dll", "UnhandledException.dll"}
             File.Copy(Path.Combine(Servidor.Raiz, "bin", archivo), Path.Combine(Carpeta, archivo))
         Next
@@ -88,8 +67,10 @@ Public Class UpdaterLocal
         Using p As Process = Process.Start(psi)
             p.StandardInput.Write(entrada)
             p.StandardInput.Close()
-            Salida = p.StandardOutput.ReadToEnd
-            p.WaitForExit()
+            Dim lectura = p.StandardOutput.ReadToEndAsync
+            ' A run that hangs is ended, so the test fails instead of waiting forever.
+            If Not p.WaitForExit(300000) Then p.Kill()
+            Salida = lectura.Result
             Return p.ExitCode
         End Using
     End Function

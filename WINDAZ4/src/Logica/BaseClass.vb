@@ -3,7 +3,7 @@
 ''' each data member returns Nothing or False on failure with the reason in MessageError.
 ''' </summary>
 Public Class BaseClass
-    Public oDat As Configuraciones.AccesoDatos
+    Public oDat As New Configuraciones.AccesoDatos
     Public MessageError As String = String.Empty
 
     Public Sub InicializarC(conexion As SqlConnection)
