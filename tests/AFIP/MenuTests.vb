@@ -25,7 +25,7 @@ Public Class MenuTests
     End Function
 
     <Fact>
-    Public Sub Menu_MuestraUsuarioYEmpresa_YSeDeshabilitaSinSuSistema()
+    Public Sub Menu_muestra_usuario_y_empresa_y_se_deshabilita_sin_su_sistema()
         WINDAZ4.GlobalVars.usuario = "prueba"
         Using frm As AFIP.frmPrincipal = Mostrar("W80_AFIP")
             Assert.Equal("DAZ001", WINDAZ4.Controles.Formularios.frmMenuRENROVAN.oAcd.Conexion.Database)
@@ -40,14 +40,14 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub Inicializar_ConServidorCaido_DevuelveFalsoConElError()
+    Public Sub Inicializar_con_servidor_caido_devuelve_falso_con_el_error()
         Dim oGen As New WINDAZ4.GeneralesLogica
         Assert.False(oGen.Inicializar("127.0.0.1,1", "DAZ000", "sa", "sa", True, 1, False))
         Assert.NotEmpty(oGen.MessageError)
     End Sub
 
     <Fact>
-    Public Sub LeerIni_TomaServidorUsuarioYPassword_SaltandoComentarios()
+    Public Sub LeerIni_toma_servidor_usuario_y_password_saltando_comentarios()
         Dim archivo As String = Path.Combine(servidor.Datos, "DAZ999.dat")
         File.WriteAllLines(archivo, {"[SQL]", "; Servidor=otro", "Servidor = 10.1.1.1,1433", "Usuario=usr", "Password=a=b"})
         Dim anteriores = {WINDAZ4.GlobalVars.servidorSQL, WINDAZ4.GlobalVars.usuarioSQL, WINDAZ4.GlobalVars.passwordSQL}
@@ -62,7 +62,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub PopUp_MuestraElErrorYEnviarDejaElInformeParaMailError()
+    Public Sub PopUp_muestra_el_error_y_Enviar_deja_el_informe_para_MailError()
         Dim ex As New InvalidOperationException("Falla de prueba")
         Dim carpeta As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Errores")
         Dim previos As Integer = If(Directory.Exists(carpeta), Directory.GetFiles(carpeta).Length, 0)

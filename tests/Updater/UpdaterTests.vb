@@ -17,7 +17,7 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub PrimeraCorridaCreaDAZ000()
+    Public Sub Primera_corrida_crea_DAZ000()
         Using local As New UpdaterLocal
             Assert.Equal(0, local.Correr(""))
             Assert.Equal("N", Valor(local, "DAZ000", "SELECT P_VALOR FROM PARAMETROS WHERE P_CAMPO = 'ACTUALIZACION_EN_CURSO'"))
@@ -30,7 +30,7 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub EmpresaActualizaSusBases()
+    Public Sub Empresa_actualiza_sus_bases()
         Using local As New UpdaterLocal
             Assert.Equal(0, local.Correr(""))
             Assert.Equal(255, local.Correr("", "N" & vbLf))
@@ -43,7 +43,7 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub TerceraCorridaNoCambiaNada()
+    Public Sub Tercera_corrida_no_cambia_nada()
         Using local As New UpdaterLocal
             local.Correr("")
             local.AgregarEmpresa(1)
@@ -57,7 +57,7 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub Solo0NoTocaLasEmpresas()
+    Public Sub Solo0_no_toca_las_empresas()
         Using local As New UpdaterLocal
             local.Correr("")
             local.AgregarEmpresa(1)
@@ -67,7 +67,7 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub DazSoloActualizaEsaEmpresa()
+    Public Sub Daz_solo_actualiza_esa_empresa()
         Using local As New UpdaterLocal
             local.Correr("")
             local.AgregarEmpresa(1)
@@ -78,18 +78,19 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub BaseObligatoriaFaltante()
+    Public Sub Base_obligatoria_faltante()
         Using local As New UpdaterLocal
             local.Correr("")
             local.AgregarEmpresa(1)
             local.AgregarEmpresa(2)
             Assert.Equal(12, local.Correr(""))
             Assert.Equal(0, local.Tabla("DAZ001", "SELECT * FROM INFORMATION_SCHEMA.TABLES").Rows.Count)
+            Assert.Equal("N", Valor(local, "DAZ000", "SELECT P_VALOR FROM PARAMETROS WHERE P_CAMPO = 'ACTUALIZACION_EN_CURSO'"))
         End Using
     End Sub
 
     <Fact>
-    Public Sub ParametrosSoloSeAgregan()
+    Public Sub Parametros_solo_se_agregan()
         Using local As New UpdaterLocal
             local.Correr("")
             local.Ejecutar("DAZ000", "UPDATE PARAMETROS SET P_DESCRIPCION = 'local' WHERE P_CAMPO = 'ES_SERVER_UNIFICADO'; " &
@@ -102,7 +103,7 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub SistemasSoloSeAgregan()
+    Public Sub Sistemas_solo_se_agregan()
         Using local As New UpdaterLocal
             local.Correr("")
             local.Ejecutar("DAZ000", "UPDATE TA_SIS SET S_DESCRIPCION = 'local'; INSERT INTO TA_SIS VALUES ('W99_LOCAL', 'local')")
@@ -113,7 +114,7 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
-    Public Sub ScriptFallidoSeDeshace()
+    Public Sub Script_fallido_se_deshace()
         Using local As New UpdaterLocal, cn As SqlConnection = local.Abrir("DAZ000")
             Dim oUpt As New WINDAZ4.Updater.UpdaterLogica
             oUpt.InicializarC(cn)
