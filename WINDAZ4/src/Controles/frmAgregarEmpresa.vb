@@ -16,23 +16,8 @@ Namespace Controles
         Private ReadOnly btnCancelar As New Button With {.Text = "Cancelar", .Location = New Point(254, 125), .Size = New Size(100, 30), .DialogResult = DialogResult.Cancel}
 
         Public Sub New()
-            Text = "Agregar empresa"
-            ClientSize = New Size(370, 170)
-            FormBorderStyle = FormBorderStyle.FixedDialog
-            StartPosition = FormStartPosition.CenterScreen
-            MaximizeBox = False
-            MinimizeBox = False
-            Dim fila As Integer = 15
-            For Each par In {("Número (1 a 999)", txtNumero), ("Razón social", txtNombre), ("CUIT", txtCuit)}
-                Controls.Add(New Label With {.Text = par.Item1, .Location = New Point(12, fila + 3), .Size = New Size(130, 20)})
-                par.Item2.Location = New Point(148, fila)
-                par.Item2.Width = 206
-                Controls.Add(par.Item2)
-                fila += 35
-            Next
-            Controls.AddRange(New Control() {btnAceptar, btnCancelar})
-            AcceptButton = btnAceptar
-            CancelButton = btnCancelar
+            Dialogos.Preparar(Me, "Agregar empresa", New Size(370, 170))
+            Dialogos.AgregarCampos(Me, {("Número (1 a 999)", txtNumero), ("Razón social", txtNombre), ("CUIT", txtCuit)}, btnAceptar, btnCancelar)
         End Sub
 
         ''' <summary>

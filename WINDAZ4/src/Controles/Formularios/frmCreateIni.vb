@@ -16,23 +16,8 @@ Namespace Controles.Formularios
         Private ReadOnly btnCancelar As New Button With {.Text = "Cancelar", .Location = New Point(254, 160), .Size = New Size(100, 30), .DialogResult = DialogResult.Cancel}
 
         Public Sub New()
-            Text = "Crear configuración"
-            ClientSize = New Size(370, 205)
-            FormBorderStyle = FormBorderStyle.FixedDialog
-            StartPosition = FormStartPosition.CenterScreen
-            MaximizeBox = False
-            MinimizeBox = False
-            Dim fila As Integer = 15
-            For Each par In {("Archivo", txtArchivo), ("Servidor (host,puerto)", txtServidor), ("Usuario SQL", txtUsuario), ("Contraseña", txtPassword)}
-                Controls.Add(New Label With {.Text = par.Item1, .Location = New Point(12, fila + 3), .Size = New Size(130, 20)})
-                par.Item2.Location = New Point(148, fila)
-                par.Item2.Width = 206
-                Controls.Add(par.Item2)
-                fila += 35
-            Next
-            Controls.AddRange(New Control() {btnAceptar, btnCancelar})
-            AcceptButton = btnAceptar
-            CancelButton = btnCancelar
+            Dialogos.Preparar(Me, "Crear configuración", New Size(370, 205))
+            Dialogos.AgregarCampos(Me, {("Archivo", txtArchivo), ("Servidor (host,puerto)", txtServidor), ("Usuario SQL", txtUsuario), ("Contraseña", txtPassword)}, btnAceptar, btnCancelar)
         End Sub
 
         Private Sub btnAceptar_Click(sender As Object, e As EventArgs) Handles btnAceptar.Click

@@ -14,12 +14,7 @@ Namespace Controles.Formularios
         Private ReadOnly btnCancelar As New Button With {.Text = "Cancelar", .Location = New Point(212, 182), .Size = New Size(100, 30), .DialogResult = DialogResult.Cancel}
 
         Public Sub New()
-            Text = "Seleccionar empresa"
-            ClientSize = New Size(324, 224)
-            FormBorderStyle = FormBorderStyle.FixedDialog
-            StartPosition = FormStartPosition.CenterScreen
-            MaximizeBox = False
-            MinimizeBox = False
+            Dialogos.Preparar(Me, "Seleccionar empresa", New Size(324, 224))
             Dim carpeta As New IO.DirectoryInfo(Application.StartupPath)
             Dim archivos = carpeta.GetFiles("DAZ*.dat").Where(Function(f) f.Extension = ".dat").ToList
             If archivos.Count = 0 AndAlso carpeta.Name.ToLower = "bin" Then archivos = carpeta.Parent.GetFiles("DAZ*.dat").Where(Function(f) f.Extension = ".dat").ToList
