@@ -101,8 +101,8 @@ Public Class frmExportarClipper
     End Sub
 
     Private Sub SetVisibleCerrar(ByVal b As Boolean)
-        If Me.btnCerrar.InvokeRequired Then
-            Me.btnCerrar.Invoke(New Action(Of Boolean)(AddressOf SetVisibleCerrar), New Object() {b})
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of Boolean)(AddressOf SetVisibleCerrar), New Object() {b})
         Else
             Me.btnCerrar.Visible = b
         End If

@@ -130,8 +130,8 @@ Public Class frmLlevarNovedades
     End Sub
 
     Private Sub SetVisibleCerrar(b As Boolean)
-        If btnCerrar.InvokeRequired Then
-            btnCerrar.Invoke(New Action(Of Boolean)(AddressOf SetVisibleCerrar), {b})
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of Boolean)(AddressOf SetVisibleCerrar), {b})
         Else
             btnCerrar.Visible = b
         End If

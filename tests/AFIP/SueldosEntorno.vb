@@ -76,13 +76,19 @@ Public Class SueldosEntorno
 
     ''' <summary>
     ''' A handler for frmLlevarNovedades / frmExportarClipper: once the work ends and Cerrar shows,
-    ''' keeps the title in titulo(0) and closes.
+    ''' keeps the title in titulo(0) and closes with Cerrar. A Cerrar made on the worker's thread
+    ''' can't be clicked: titulo(0) then says so and the form is closed without it.
     ''' </summary>
     Public Shared Function AlTerminar(tipo As String, titulo As String()) As Func(Of Form, Boolean)
         Return Function(f)
                    If f.GetType.Name <> tipo OrElse Not Ctl(Of Button)(f, "btnCerrar").Visible Then Return False
-                   titulo(0) = f.Controls.Find("lblTitulo", True).Single.Text
-                   Ctl(Of Button)(f, "btnCerrar").PerformClick()
+                   If Ctl(Of Button)(f, "btnCerrar").InvokeRequired Then
+                       titulo(0) = "Cerrar hecho en otro hilo"
+                       f.Close()
+                   Else
+                       titulo(0) = f.Controls.Find("lblTitulo", True).Single.Text
+                       Ctl(Of Button)(f, "btnCerrar").PerformClick()
+                   End If
                    Return True
                End Function
     End Function
