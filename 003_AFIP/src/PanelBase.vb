@@ -129,6 +129,7 @@ Public MustInherit Class PanelBase
         combo.DropDownStyle = ComboBoxStyle.DropDownList
         combo.Width = Width
         combo.Name = name
+        combo.BindingContext = New BindingContext
 
         Return combo
     End Function

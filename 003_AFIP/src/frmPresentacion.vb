@@ -56,6 +56,7 @@ Public Class frmPresentacion
             txtPiso.Text = IIf(IsDBNull(dtPresentacion.Rows(0)("P_PISO")), String.Empty, dtPresentacion.Rows(0)("P_PISO"))
             txtDpto.Text = IIf(IsDBNull(dtPresentacion.Rows(0)("P_DPTO")), String.Empty, dtPresentacion.Rows(0)("P_DPTO"))
             comboProvincia.SelectedValue = dtPresentacion.Rows(0)("P_PCIA")
+            txtLocalidad.Text = IIf(IsDBNull(dtPresentacion.Rows(0)("P_LOCA")), String.Empty, dtPresentacion.Rows(0)("P_LOCA"))
             txtCodPos.Text = dtPresentacion.Rows(0)("P_CODPOS")
 
             Dim contador As Short = 0

@@ -53,9 +53,7 @@ Public Class PresentacionTests
     Public Sub Abre_una_presentacion_importada()
         Assert.True(e.Importar(e.Carpeta({"20123456786_2024_presentacion_001.xml"}), False, New List(Of ErrorSiRADIG)))
 
-        ' As frmSiRADIG's grid opens it: constructor, then shown. (Under Mono the panels' own combos,
-        ' bound before the form has a binding context, show their first item; their values are
-        ' checked through the screen's fields that hold text.)
+        ' As frmSiRADIG's grid opens it: constructor, then shown.
         Dim f As New frmPresentacion(1, 2024, 1, New Date(2024, 3, 15))
         f.Show()
         Application.DoEvents()
@@ -67,12 +65,14 @@ Public Class PresentacionTests
         Assert.Equal("1234", Ctl(Of TextBox)(f, "txtNro").Text)
         Assert.Equal("A", Ctl(Of TextBox)(f, "txtDpto").Text)
         Assert.Equal("1043", Ctl(Of TextBox)(f, "txtCodPos").Text)
+        Assert.Equal("CABA", Ctl(Of TextBox)(f, "txtLocalidad").Text)
 
         Dim fam = Paneles(Of PanelFamiliar)(f, "tabFamilia")
         Assert.Equal({"GARCIA", "PEREZ"}, fam.Select(Function(p) p.GetApellido))
         Assert.Equal("25111222", fam(0).GetDocumento)
         Assert.Equal(New Date(2024, 1, 10), fam(1).GetFecha.Date)
         Assert.Equal(50S, fam(1).GetPorcentaje)
+        Assert.Equal({"Cónyuge", "Hijo/a menor de 18 años"}, fam.Select(Function(p) p.Controls("comboParentesco").Text))
 
         Dim liq = Paneles(Of PanelLiquidacion)(f, "tabOtremp")
         Assert.Equal(2, liq.Length)
@@ -84,6 +84,7 @@ Public Class PresentacionTests
         Dim ded = Paneles(Of PanelDeduccion)(f, "tabDeducciones")
         Assert.Equal({1000.5D, 1000.5D, 1000.5D, 700D}, ded.Select(Function(p) p.GetMonto))
         Assert.Equal("PREPAGA SA", ded(0).GetDenominacion)
+        Assert.Equal("Cuotas médico asistenciales", ded(0).Controls("comboTipo").Text)
         Assert.Equal("Gastos", ded(3).GetDescAdicional)
 
         Dim aj As PanelAjuste = Assert.Single(Paneles(Of PanelAjuste)(f, "tabAjustes"))

@@ -46,7 +46,7 @@ Partial Public Class GananciasLogica
     ''' </summary>
     Public Function BuscarPresentacion(legajo As Long, anio As Short, secuencia As Short, fecha As Date, Optional trans As SqlTransaction = Nothing) As DataTable
         Return Tabla("SELECT P_LEGAJO, ISNULL(G_APELLIDO, '') AS G_APELLIDO, G_NOMBRE, T_TIPO_DOC, ISNULL(G_CUIL, '') AS G_CUIL, " &
-                     "ISNULL(P_CALLE, '') AS P_CALLE, P_NRO, P_PISO, P_DPTO, P_PCIA, ISNULL(P_CODPOS, '') AS P_CODPOS " &
+                     "ISNULL(P_CALLE, '') AS P_CALLE, P_NRO, P_PISO, P_DPTO, P_PCIA, P_LOCA, ISNULL(P_CODPOS, '') AS P_CODPOS " &
                      "FROM [sue].[G4TA_PRESENTACION] WHERE " & Clave, trans, Pares(legajo, anio, secuencia, fecha))
     End Function
 
