@@ -114,6 +114,19 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
+    Public Sub Server_SUBE_llena_las_tablas_SUBE_de_DAZ000()
+        Using local As New UpdaterLocal, sube As New SqlConnection("Data Source=127.0.0.1,14321;Initial Catalog=UPDATE_SUBEXXX;User ID=sa;Password=sa;Pooling=False"),
+              cmd As New SqlCommand("DELETE FROM SUBE_PROVEEDORES; INSERT INTO SUBE_PROVEEDORES (P_PROVEEDOR, P_DES) VALUES (7, 'PROVEEDOR SUBE')", sube)
+            sube.Open()
+            cmd.ExecuteNonQuery()
+            local.Correr("")
+            local.Ejecutar("DAZ000", "UPDATE PARAMETROS SET P_VALOR = 'S' WHERE P_CAMPO = 'ES_SERVER_SUBE'")
+            Assert.Equal(0, local.Correr("-solo0"))
+            Assert.Equal("PROVEEDOR SUBE", Valor(local, "DAZ000", "SELECT P_DES FROM SUBE_PROVEEDORES WHERE P_PROVEEDOR = 7"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Script_fallido_se_deshace()
         Using local As New UpdaterLocal, cn As SqlConnection = local.Abrir("DAZ000")
             Dim oUpt As New WINDAZ4.Updater.UpdaterLogica
