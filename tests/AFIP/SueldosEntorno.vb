@@ -81,13 +81,15 @@ Public Class SueldosEntorno
     ''' </summary>
     Public Shared Function AlTerminar(tipo As String, titulo As String()) As Func(Of Form, Boolean)
         Return Function(f)
-                   If f.GetType.Name <> tipo OrElse Not Ctl(Of Button)(f, "btnCerrar").Visible Then Return False
-                   If Ctl(Of Button)(f, "btnCerrar").InvokeRequired Then
+                   If f.GetType.Name <> tipo Then Return False
+                   Dim cerrar As Button = Ctl(Of Button)(f, "btnCerrar")
+                   If Not cerrar.Visible Then Return False
+                   If cerrar.InvokeRequired Then
                        titulo(0) = "Cerrar hecho en otro hilo"
                        f.Close()
                    Else
                        titulo(0) = f.Controls.Find("lblTitulo", True).Single.Text
-                       Ctl(Of Button)(f, "btnCerrar").PerformClick()
+                       cerrar.PerformClick()
                    End If
                    Return True
                End Function
