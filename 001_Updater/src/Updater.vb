@@ -31,7 +31,7 @@ Module Updater
         Environment.ExitCode = 5
         Dim agrs = Environment.GetCommandLineArgs
         If RM.RunningVistaOrLater() Then
-            RM.RegisterApplicationRestart(agrs.ToString, 128)
+            RM.RegisterApplicationRestart(String.Join(" ", agrs.Skip(1)), 128)
         End If
         Console.Presentacion("DAZ - Updater", "Actualizador de bases de datos", 150, 40, 150, 10000, 80)
         Console.Logear("Actualización iniciada | Versión exe: {0} | Versión dll: {1}", Assembly.GetExecutingAssembly().GetName().Version, FileVersionInfo.GetVersionInfo(IO.Path.Combine(Application.StartupPath, "WINDAZ4.dll")).FileVersion)
@@ -200,6 +200,9 @@ Module Updater
 
         Dim trans As SqlTransaction = Nothing
 
+        ' Set once this run has set ACTUALIZACION_EN_CURSO to S, so only this run resets it.
+        Dim banderaPropia As Boolean = False
+
         Try
             Console.InfoAutoSubir("Conectando con la base de datos local")
             Console.DebugAuto("Servidor: " & GlobalVars.servidorSQL)
@@ -291,7 +294,7 @@ Module Updater
                 ' Polls every 10 seconds with no upper bound, and the loop ends only when
                 ' another run sets the flag back to N. Only after that is the flag set to S
                 ' for this run.
-                While resultadoBusqueda.Rows(0)("P_VALOR") = "S"
+                While resultadoBusqueda.Rows.Count > 0 AndAlso resultadoBusqueda.Rows(0)("P_VALOR") = "S"
                     Console.WarnAuto("Hay otra actualización en curso en este momento. Espere por favor")
                     Threading.Thread.Sleep(10000)
                     resultadoBusqueda = param.Traer("DAZ_UPDATER", "ACTUALIZACION_EN_CURSO", Nothing)
@@ -299,6 +302,7 @@ Module Updater
 
                 Console.TraceAutoBajar("Bandera ACTUALIZACION_EN_CURSO seteada = S")
                 param.Update("ACTUALIZACION_EN_CURSO", "S")
+                banderaPropia = True
             Else
                 ' When the parameter cannot be read, the update proceeds without waiting and
                 ' without setting the flag.
@@ -380,6 +384,7 @@ Module Updater
 
                             If tEmp.Rows.Count = 0 Then
                                 reintentar = True
+                                Continue While
                             Else
                                 ' okUpd is True only when companies were added through the
                                 ' dialog in this run. It later suppresses removal of obsolete
@@ -692,9 +697,10 @@ Module Updater
             End Try
 
         Finally
-            ' This runs on every exit from the Try, including the early Returns before the
-            ' flag was set to S and the exception path, so the flag always ends as N.
-            param.Update("ACTUALIZACION_EN_CURSO", "N")
+            ' This runs on every exit from the Try, including the exception path, so a flag that
+            ' this run set to S always ends as N. A flag it never set, such as another run's
+            ' while waiting for it, is left alone.
+            If banderaPropia Then param.Update("ACTUALIZACION_EN_CURSO", "N")
             Console.Success("Actualización finalizada")
         End Try
 
@@ -728,12 +734,14 @@ Module Updater
         End If
 
         Try
-            ' If the compare throws a SqlException, dbOrigenSchema keeps the schema read from
-            ' the origin. The script below is then built from that instead of from a
-            ' comparison.
             dbOrigenSchema = DBDiff.Schema.SQLServer.Generates.Generates.Generate.Compare(dbDestino.Process, dbOrigenSchema)
         Catch ex As SqlException
             'Access violation. Seguramente un stored con select * from
+            ' No script, so the base's update fails (see EjecutarUpdate) instead of running the
+            ' whole origin schema as if it were a diff. A missing base is reported by the
+            ' update loop before that.
+            Console.WarnAuto("No se pudo leer el esquema de {0}: {1}", baseDestino, ex.Message)
+            Return Nothing
         End Try
 
         Return dbOrigenSchema.ToSqlDiff.ToSQL
@@ -857,17 +865,19 @@ Module Updater
     ''' </summary>
     Private Function CorrerActualizacion(ByVal oUpt As UpdaterLogica, ByVal update As UpdateScript, ByVal transaccion As SqlTransaction) As Boolean
         Console.InfoAuto("Ejecutando scripts de actualización para " & update.Base)
+        If Not update.Obligatorio Then transaccion.Save(update.Base)
         If oUpt.EjecutarUpdate(update.Script, transaccion) = True Then
             oUpt.LoggearUpdate(update.Base, True, "Actualización correcta", update.Script, transaccion)
             Console.SuccessAuto("Actualización correcta")
         Else
             Dim msg As String = oUpt.MessageError & " durante " & oUpt.UltimoScript
-            ' Rolling back here undoes every base already updated in this run, because all
-            ' scripts share one transaction. The failure log is then written with Nothing as
-            ' transaction so it survives the rollback. The success log above is written inside
-            ' the transaction and is kept only if it commits.
-            oUpt.CancelarTransaccion(transaccion)
-            oUpt.LoggearUpdate(update.Base, False, msg, update.Script, Nothing)
+            ' A mandatory base rolls back the shared transaction, undoing every base already
+            ' updated in this run, and its failure log is written with Nothing as transaction so
+            ' it survives. An optional base rolls back only to its savepoint, so the run goes on
+            ' in the same transaction and its failure log is kept if that commits, like the
+            ' success log above.
+            If update.Obligatorio Then oUpt.CancelarTransaccion(transaccion) Else transaccion.Rollback(update.Base)
+            oUpt.LoggearUpdate(update.Base, False, msg, update.Script, If(update.Obligatorio, Nothing, transaccion))
             Console.ErrorAuto(String.Format("Error al intentar actualizar {0}: {1}", update.Base, msg))
             ' Only a mandatory base makes the caller stop with exit code 12. An optional base
             ' returns True.

@@ -178,7 +178,7 @@ Partial Public Class Session
         Dim def = "CREATE " & s.Text.Substring(t(k).Pos - t(0).Pos)
         Dim sal = Attach(dbn)
         Dim exists = LoadDef(sal, sch, name) IsNot Nothing
-        If exists AndAlso Not isAlter Then Throw New SqlError($"There is already an object named '{name}' in the database.", 2714)
+        If Not isAlter AndAlso ObjectId($"[{dbn}].[{sch}].[{name}]") IsNot Nothing Then Throw New SqlError($"There is already an object named '{name}' in the database.", 2714)
         If Not exists AndAlso t(0).IsW("ALTER") Then Throw New SqlError($"Invalid object name '{name}'.", 208)
         Using c = Conn.CreateCommand()
             c.CommandText = $"INSERT OR REPLACE INTO {sal}.__procs (schema_name, name, type, definition, created, modified) VALUES " &
@@ -257,6 +257,9 @@ Partial Public Class Session
             procDepth += 1
             Try
                 If args.Count > 0 Then ExecText(ToStr(args(0).Value), sc)
+                For Each a In args.Skip(2)
+                    a.Value = sc.Vars(a.Name).Value
+                Next
             Finally
                 procDepth -= 1
             End Try

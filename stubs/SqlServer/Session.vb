@@ -216,15 +216,20 @@ Partial Public Class Session
             End If
             r.R.ReadUInt16()
             Dim args As New List(Of Arg)
+            Dim salidas As New List(Of (Arg, ColInfo))
             While Not r.AtEnd
                 Dim pk = data(CInt(r.R.BaseStream.Position))
                 If pk = &H80 OrElse pk = &HFF Then Exit While
-                Dim pn = r.BVar().ToLowerInvariant()
-                r.R.ReadByte()
+                Dim nombre = r.BVar()
+                Dim salida = (r.R.ReadByte() And 1) = 1
                 Dim ti = r.ReadType()
-                args.Add(New Arg With {.Name = pn, .Value = ToStore(r.ReadValue(ti)), .Type = ti.SqlName()})
+                args.Add(New Arg With {.Name = nombre.ToLowerInvariant(), .Value = ToStore(r.ReadValue(ti)), .Type = ti.SqlName()})
+                If salida Then salidas.Add((args.Last, ColInfo.FromDecl(nombre, args.Last.Type.Replace("(", "_").Replace(",", "_").Replace(")", ""))))
             End While
             CallProc(Lexer.Lex(name), args, New Scope)
+            For Each s In salidas ' output parameters (sp_executesql), as SqlTransaction asks @@trancount
+                Out.ReturnValue(args.IndexOf(s.Item1), s.Item2, s.Item1.Value)
+            Next
         Catch ex As Exception
             WriteError(ex)
             failed = True
@@ -239,7 +244,10 @@ Partial Public Class Session
             Select Case r.R.ReadUInt16()
                 Case 5 : BeginTran()
                 Case 7 : CommitTran()
-                Case 8 : RollbackTran()
+                Case 8 ' with a name (its length in bytes), back to that savepoint only
+                    Dim nombre = r.Chars(r.R.ReadByte() \ 2)
+                    If nombre = "" Then RollbackTran() Else RawExec($"ROLLBACK TO [{nombre}]")
+                Case 9 : RawExec($"SAVEPOINT [{r.Chars(r.R.ReadByte() \ 2)}]")
                 Case Else : Throw New SqlError("Transaction request not supported.")
             End Select
             Out.Done(&HFD, 0, 0, 0)

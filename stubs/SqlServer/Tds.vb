@@ -293,6 +293,12 @@ Public Class TokWriter
         I32(number) : B(1) : B(cls) : UsVar(msg) : BVar(srv) : BVar(proc) : I32(1)
     End Sub
 
+    ''' <summary>RETURNVALUE: an output parameter's value once the RPC has run.</summary>
+    Public Sub ReturnValue(ordinal As Integer, c As ColInfo, v As Object)
+        B(&HAC) : U16(ordinal) : BVar(c.Name) : B(1) : I32(0) : U16(0)
+        TypeInfo(c) : Value(c, v)
+    End Sub
+
     Public Sub ColMeta(cols As List(Of ColInfo))
         B(&H81) : U16(cols.Count)
         For Each c In cols

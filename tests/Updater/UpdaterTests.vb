@@ -90,6 +90,20 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
+    Public Sub Base_opcional_fallida_no_deshace_las_demas()
+        Using local As New UpdaterLocal
+            local.Correr("")
+            local.AgregarEmpresa(1)
+            local.Ejecutar("CO001", "CREATE TABLE [dbo].[DAZ_CO_EMPRESA] ([A] INT)")
+            Assert.Equal(0, local.Correr(""))
+            Assert.NotEqual(0, local.Tabla("DAZ001", "SELECT * FROM INFORMATION_SCHEMA.TABLES").Rows.Count)
+            Assert.Equal(0, local.Tabla("CO001", "SELECT * FROM INFORMATION_SCHEMA.ROUTINES").Rows.Count)
+            Assert.Equal(1, CInt(Valor(local, "WO001", "SELECT COUNT(*) FROM INFORMATION_SCHEMA.ROUTINES WHERE ROUTINE_NAME = 'DAZ_PERIODO'")))
+            Assert.False(CBool(Valor(local, "DAZ000", "SELECT L_CORRECTO FROM UPDATES_LOG WHERE L_BASE = 'CO001'")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Parametros_solo_se_agregan()
         Using local As New UpdaterLocal
             local.Correr("")

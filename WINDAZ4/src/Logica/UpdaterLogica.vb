@@ -34,9 +34,15 @@ Namespace Updater
         ''' <summary>
         ''' Runs a script of batches separated by lines GO (a DBDiff script starts with USE [base]),
         ''' stopping at the first failure (False, the reason in MessageError, the batch in
-        ''' UltimoScript). The connection goes back to its database afterwards.
+        ''' UltimoScript). The connection goes back to its database afterwards. A script of Nothing
+        ''' (the base's schema could not be read) fails with nothing run.
         ''' </summary>
         Public Function EjecutarUpdate(script As String, trans As SqlTransaction) As Boolean
+            If script Is Nothing Then
+                MessageError = "No se pudo leer el esquema de la base"
+                UltimoScript = String.Empty
+                Return False
+            End If
             Dim base As String = Conexion.Database
             Try
                 For Each lote As String In Regex.Split(If(script, String.Empty), "^[ \t]*GO[ \t]*\r?$", RegexOptions.Multiline Or RegexOptions.IgnoreCase)
