@@ -8,10 +8,11 @@ Public MustInherit Class PanelBase
     ''' <summary>
     ''' This has the Click handler signature so it can be wired straight to a remove button. It
     ''' takes the panel out of its parent's Controls, so the panel must already be hosted in a
-    ''' parent.
+    ''' parent, and then disposes it.
     ''' </summary>
     Friend Sub Delete(sender As Object, e As EventArgs)
         Me.Parent.Controls.Remove(Me)
+        Me.Dispose()
     End Sub
 
     ''' <summary>

@@ -41,6 +41,7 @@ Public Class SiRADIGLogica : Inherits BaseClass
                 Dim existeErrores As Boolean = False
                 Dim generarErrores As Boolean = True
                 Dim existeImportado As Boolean = False
+                Dim reemplaza As Boolean = False
 
                 '
                 'parsear cabecera
@@ -69,14 +70,9 @@ Public Class SiRADIGLogica : Inherits BaseClass
 
                     If oGan.BuscarPresentacion(Presentacion.empleado.legajo, Presentacion.periodo, Presentacion.nroPresentacion, Presentacion.fechaPresentacion, Nothing).Rows.Count > 0 Then
                         If reimporta Then
-                            ' The old copy is deleted here, outside the transaction opened in
-                            ' InsertarDatosEmpleado, before the new file is parsed. The deletion
-                            ' stays in effect even when the new copy is later not saved.
-                            If oGan.EliminarPresentacion(Presentacion.empleado.legajo, Presentacion.periodo, Presentacion.nroPresentacion, Presentacion.fechaPresentacion, Nothing) = False Then
-                                listaErrores.Add(New ErrorSiRADIG($"Error al elimiar presentación {Presentacion.nroPresentacion} del día {Presentacion.fechaPresentacion} del legajo {Presentacion.empleado.legajo} ({oGan.MessageError}). No se importará", Presentacion.nombreXml))
-                                generarErrores = False
-
-                            End If
+                            ' The old copy is deleted by InsertarDatosEmpleado, inside the
+                            ' transaction of the save, so it stays when the new copy is not saved.
+                            reemplaza = True
                         Else
                             ' The presentation already exists and reimport is off. The file counts
                             ' as imported and moves to IMPORTADOS, but nothing is saved and result
@@ -91,42 +87,42 @@ Public Class SiRADIGLogica : Inherits BaseClass
                     '
                     'parsear familia
                     '
-                    existeErrores = existeErrores OrElse ParseFamilia(xml, Presentacion, listaErrores)
+                    existeErrores = existeErrores Or ParseFamilia(xml, Presentacion, listaErrores)
                 End If
 
                 If generarErrores Then
                     '
                     'parsear otrosEmp
                     '
-                    existeErrores = existeErrores OrElse ParseOtrosEmp(xml, Presentacion, listaErrores)
+                    existeErrores = existeErrores Or ParseOtrosEmp(xml, Presentacion, listaErrores)
                 End If
 
                 If generarErrores Then
                     '
                     'parsear deduccion
                     '
-                    existeErrores = existeErrores OrElse ParseDeduccion(xml, Presentacion, listaErrores)
+                    existeErrores = existeErrores Or ParseDeduccion(xml, Presentacion, listaErrores)
                 End If
 
                 If generarErrores Then
                     '
                     'parsear retper
                     '
-                    existeErrores = existeErrores OrElse ParseRetPerPago(xml, Presentacion, listaErrores)
+                    existeErrores = existeErrores Or ParseRetPerPago(xml, Presentacion, listaErrores)
                 End If
 
                 If generarErrores Then
                     '
                     'parsear ajustes
                     '
-                    existeErrores = existeErrores OrElse ParseAjuste(xml, Presentacion, listaErrores)
+                    existeErrores = existeErrores Or ParseAjuste(xml, Presentacion, listaErrores)
                 End If
 
                 If generarErrores Then
                     '
                     'parsear adicionales
                     '
-                    existeErrores = existeErrores OrElse ParseAdicional(xml, Presentacion, listaErrores)
+                    existeErrores = existeErrores Or ParseAdicional(xml, Presentacion, listaErrores)
 
                 End If
 
@@ -156,7 +152,7 @@ Public Class SiRADIGLogica : Inherits BaseClass
                     ' Unknown nodes anywhere block the save, even when every known field parsed.
                     If generarErrores AndAlso Not existeErrores Then
 
-                        If InsertarDatosEmpleado(Presentacion, listaErrores) Then
+                        If InsertarDatosEmpleado(Presentacion, listaErrores, reemplaza) Then
                             result = True
                             existeImportado = True
                         End If
@@ -192,13 +188,18 @@ Public Class SiRADIGLogica : Inherits BaseClass
         Return result
     End Function
 
-    Private Function InsertarDatosEmpleado(presentacion As _Presentacion, listaErrores As List(Of ErrorSiRADIG)) As Boolean
+    Private Function InsertarDatosEmpleado(presentacion As _Presentacion, listaErrores As List(Of ErrorSiRADIG), reemplaza As Boolean) As Boolean
 
         ' Every failure below rolls back and returns False, and only the last step commits. A
         ' presentation is therefore saved whole or not at all.
         Dim trans As SqlTransaction = oGan.EmpezarTransaccion(IsolationLevel.ReadCommitted)
         Dim cantReg As Integer = 0
 
+        If reemplaza AndAlso oGan.EliminarPresentacion(presentacion.empleado.legajo, presentacion.periodo, presentacion.nroPresentacion, presentacion.fechaPresentacion, trans) = False Then
+            MyBase.CancelarTransaccion(trans)
+            listaErrores.Add(New ErrorSiRADIG($"Error al elimiar presentación {presentacion.nroPresentacion} del día {presentacion.fechaPresentacion} del legajo {presentacion.empleado.legajo} ({oGan.MessageError}). No se importará", presentacion.nombreXml))
+            Return False
+        End If
 
         ' Marking runs first and inside the transaction, so it is undone together with the rest if
         ' any later save fails.
@@ -730,7 +731,7 @@ Public Class SiRADIGLogica : Inherits BaseClass
                     End Try
 
                     Try
-                        nuevoIngAp.remuneracionesJudiciales += ingApEmp.Element("remuJudiciales").Value.Replace("."c, ","c)
+                        nuevoIngAp.remuneracionesJudiciales += ingApEmp.Element("remunJudiciales").Value.Replace("."c, ","c)
                         ' The judicial amount is added to ganBrut only when its own conversion
                         ' succeeded.
                         nuevoIngAp.ganBrut += nuevoIngAp.remuneracionesJudiciales

@@ -22,7 +22,7 @@ Public Class frmSiRADIG
                 ' The folder is created before the UI is disabled, so a bad path aborts with the
                 ' buttons still usable.
                 Directory.CreateDirectory(IO.Path.Combine(folderDialog.SelectedPath, "IMPORTADOS"))
-            Catch ex As DirectoryNotFoundException
+            Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
                 MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End Try
@@ -49,7 +49,7 @@ Public Class frmSiRADIG
                 End If
 
             Catch ex As Exception
-
+                errores.Add(New ErrorSiRADIG(ex.Message, String.Empty))
             End Try
 
 
@@ -58,13 +58,15 @@ Public Class frmSiRADIG
 
             ' The grid is refreshed only when processing reports success. Errors collected so far
             ' are shown either way.
-            If sirad.Procesar(folderDialog.SelectedPath, errores, chkReimporta.Checked, False) Then
+            Try
+                If sirad.Procesar(folderDialog.SelectedPath, errores, chkReimporta.Checked, False) Then
 
-                LlenarGrillaPresentaciones()
+                    LlenarGrillaPresentaciones()
 
-            End If
-
-            ActivarUI(True)
+                End If
+            Finally
+                ActivarUI(True)
+            End Try
 
             ' The message appears even when processing failed. The error list follows it.
             MessageBox.Show("Importación finalizada", "W80_AFIP", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -146,9 +148,10 @@ Public Class frmSiRADIG
         Dim secuencia As Int16 = CShort(rowinfo.Cells("cSecuencia").Value)
         Dim fecha As DateTime = Date.Parse(CStr(rowinfo.Cells("cFecha").Value))
 
-        Dim fPresentacion As New frmPresentacion(legajo, año, secuencia, fecha)
+        Using fPresentacion As New frmPresentacion(legajo, año, secuencia, fecha)
 
-        fPresentacion.ShowDialog()
+            fPresentacion.ShowDialog()
+        End Using
 
     End Sub
 
@@ -235,7 +238,7 @@ Public Class frmSiRADIG
         If Me.grillaPresentaciones.InvokeRequired Then
             Me.grillaPresentaciones.Invoke(New Action(Of Boolean)(AddressOf SetEnabledGrillaPresentaciones), b)
         Else
-            Me.grillaPresentaciones.EnableAlternatingRowColor = False
+            Me.grillaPresentaciones.Enabled = b
         End If
     End Sub
 

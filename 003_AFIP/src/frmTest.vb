@@ -22,9 +22,10 @@ Public Class frmTest
             If oListErrores.Count > 0 Then
                 MessageBox.Show("Test finalizado con errores", "W80_AFIP", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
-                Dim oFrmError As New frmErrores
-                oFrmError.LlenarErrores(oListErrores)
-                oFrmError.ShowDialog()
+                Using oFrmError As New frmErrores
+                    oFrmError.LlenarErrores(oListErrores)
+                    oFrmError.ShowDialog()
+                End Using
             Else
                 MessageBox.Show("Test finalizado sin errores", "W80_AFIP", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If

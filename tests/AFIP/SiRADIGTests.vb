@@ -52,7 +52,11 @@ Public Class SiRADIGTests
 
     <Fact>
     Public Sub Graba_cada_tipo_de_detalle()
-        Assert.True(e.Importar(e.Carpeta({Perez}), False, New List(Of ErrorSiRADIG)))
+        ' Month 2 also carries a judicial remuneration, which adds to the gross income.
+        Dim judicial As String = AfipEntorno.Leer(Perez).Replace("<retGan>450</retGan>", "<retGan>450</retGan><remunJudiciales>500</remunJudiciales>")
+        Dim errores As New List(Of ErrorSiRADIG)
+        Assert.True(e.Importar(e.Carpeta({}, Perez, judicial), False, errores))
+        Assert.Empty(errores)
 
         Dim cab As DataRow = e.Tabla("SELECT * FROM [sue].[G4TA_PRESENTACION] WHERE P_LEGAJO = 1").Rows(0)
         Assert.Equal("20123456786", cab("G_CUIL"))
@@ -72,6 +76,7 @@ Public Class SiRADIGTests
         Assert.Equal(100D, CDec(liq.Rows(0)("L_ING_VIATICO")))
         Assert.Equal(800D, CDec(liq.Rows(0)("L_SAC_BRUTO")))
         Assert.Equal(450D, CDec(liq.Rows(1)("L_RET_GANANCIA")))
+        Assert.Equal(10500D, CDec(liq.Rows(1)("L_SUE_BRUTO_PERCIBIDO")))
 
         Dim otras As DataRow = e.Tabla("SELECT * FROM [sue].[G4TA_DEDUCCION] WHERE P_LEGAJO = 1 AND D_DEDUCCION = 99").Rows(0)
         Assert.Equal(7, CInt(otras("D_MES")))
@@ -140,6 +145,20 @@ Public Class SiRADIGTests
         Assert.Equal(4, CInt(e.Valor("SELECT G_REGISTROS FROM [sue].[G4TA_PRESENTACION] WHERE P_LEGAJO = 2")))
         Assert.True(CBool(e.Valor("SELECT G_ULT_PRESEN FROM [sue].[G4TA_PRESENTACION] WHERE P_LEGAJO = 2")))
         Assert.NotNull(alta)
+
+        ' A new copy that is not saved, for an unknown node or a failing save (a family member
+        ' with an empty mesHasta), leaves the stored presentation as it was.
+        Dim nodo As String = cambiado.Replace("<periodo>2024</periodo>", "<periodo>2024</periodo><nuevoDato>x</nuevoDato>")
+        Dim falla As String = cambiado.Replace("<deducciones>",
+            "<cargasFamilia><cargaFamilia><tipoDoc>96</tipoDoc><nroDoc>1</nroDoc><apellido>X</apellido><fechaNac>1990-01-01</fechaNac><mesDesde>1</mesDesde><mesHasta></mesHasta><parentesco>1</parentesco></cargaFamilia></cargasFamilia><deducciones>")
+        For Each texto In {nodo, falla}
+            errores.Clear()
+            Assert.False(e.Importar(e.Carpeta({}, Gomez, texto), True, errores))
+            Assert.Single(errores)
+            Assert.Equal(1, Cuenta("G4TA_PRESENTACION", 2))
+            Assert.Equal(4, Cuenta("G4TA_DEDUCCION", 2))
+            Assert.True(CBool(e.Valor("SELECT G_ULT_PRESEN FROM [sue].[G4TA_PRESENTACION] WHERE P_LEGAJO = 2")))
+        Next
     End Sub
 
     <Fact>
