@@ -125,7 +125,8 @@ Partial Public Class frmCalculoRetencion
             excel_export = New ExportToExcelML(grillaRetenciones)
 
             excel_export.ExportVisualSettings = True
-            excel_export.SheetName = "Retenciones " & dtpPeriodo.Text
+            ' The picker's text ("MM / yyyy") holds a slash, which Excel refuses in a sheet name.
+            excel_export.SheetName = "Retenciones " & dtpPeriodo.Value.ToString("MM-yyyy")
             ' Grid summary rows are written to the file too.
             excel_export.SummariesExportOption = SummariesOption.ExportAll
 

@@ -22,7 +22,7 @@ Public Class frmCodigos
 
     ''' <summary>
     ''' Set only when Traer returned no row for the key, and passed to Llevar as its last argument.
-    ''' It is never cleared after load.
+    ''' Cleared once the parameter is saved, so a later Accept updates it instead of inserting it again.
     ''' </summary>
     Private esNuevoCodNoRemu As Boolean = False
     Private esNuevoCodVia As Boolean = False
@@ -269,9 +269,11 @@ Public Class frmCodigos
             ' belongs to that call.
             MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ' Overrides the OK result set on the button so the dialog stays open after a failed
-            ' save. The cambio and esNuevo flags are not reset here, so a second Accept sends
-            ' every flagged field again, including ones that already saved.
+            ' save. The cambio flags are not reset, so a second Accept sends every flagged field
+            ' again; those already created go as updates, as their esNuevo flag was cleared.
             Me.DialogResult = Windows.Forms.DialogResult.None
+        ElseIf Me.cambioCodNoRemu Then
+            Me.esNuevoCodNoRemu = False
         End If
 
         If Me.cambioCodVia AndAlso Not frmPrincipal.oPam.Llevar("W04NET", _
@@ -282,6 +284,8 @@ Public Class frmCodigos
                                                                 Me.esNuevoCodVia) Then
             MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.None
+        ElseIf Me.cambioCodVia Then
+            Me.esNuevoCodVia = False
         End If
 
         If Me.cambioCodViaAju AndAlso Not frmPrincipal.oPam.Llevar("W04NET", _
@@ -292,6 +296,8 @@ Public Class frmCodigos
                                                                    Me.esNuevoCodViaAju) Then
             MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.None
+        ElseIf Me.cambioCodViaAju Then
+            Me.esNuevoCodViaAju = False
         End If
 
         If Me.cambioCodGan AndAlso Not frmPrincipal.oPam.Llevar("W04NET", _
@@ -302,6 +308,8 @@ Public Class frmCodigos
                                                                 Me.esNuevoCodGan) Then
             MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.None
+        ElseIf Me.cambioCodGan Then
+            Me.esNuevoCodGan = False
         End If
 
         If Me.cambioRubJub AndAlso Not frmPrincipal.oPam.Llevar("W04NET", _
@@ -312,6 +320,8 @@ Public Class frmCodigos
                                                                 Me.esNuevoRubJub) Then
             MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.None
+        ElseIf Me.cambioRubJub Then
+            Me.esNuevoRubJub = False
         End If
 
         If Me.cambioRubGan AndAlso Not frmPrincipal.oPam.Llevar("W04NET", _
@@ -322,6 +332,8 @@ Public Class frmCodigos
                                                                 Me.esNuevoRubGan) Then
             MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.None
+        ElseIf Me.cambioRubGan Then
+            Me.esNuevoRubGan = False
         End If
 
         If Me.cambioRubSin AndAlso Not frmPrincipal.oPam.Llevar("W04NET", _
@@ -332,6 +344,8 @@ Public Class frmCodigos
                                                                 Me.esNuevoRubSin) Then
             MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.None
+        ElseIf Me.cambioRubSin Then
+            Me.esNuevoRubSin = False
         End If
 
         If Me.cambioRubOS AndAlso Not frmPrincipal.oPam.Llevar("W04NET", _
@@ -342,6 +356,8 @@ Public Class frmCodigos
                                                                Me.esNuevoRubOS) Then
             MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.None
+        ElseIf Me.cambioRubOS Then
+            Me.esNuevoRubOS = False
         End If
 
         If Me.cambioRubSAC AndAlso Not frmPrincipal.oPam.Llevar("W04NET", _
@@ -352,6 +368,8 @@ Public Class frmCodigos
                                                                 Me.esNuevoRubSAC) Then
             MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.None
+        ElseIf Me.cambioRubSAC Then
+            Me.esNuevoRubSAC = False
         End If
 
         If Me.cambioRubVac AndAlso Not frmPrincipal.oPam.Llevar("W04NET", _
@@ -362,6 +380,8 @@ Public Class frmCodigos
                                                                 Me.esNuevoRubVac) Then
             MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.None
+        ElseIf Me.cambioRubVac Then
+            Me.esNuevoRubVac = False
         End If
 
         If Me.cambioRubNoRemu AndAlso Not frmPrincipal.oPam.Llevar("W04NET", _
@@ -372,6 +392,8 @@ Public Class frmCodigos
                                                                    Me.esNuevoRubNoRemu) Then
             MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.None
+        ElseIf Me.cambioRubNoRemu Then
+            Me.esNuevoRubNoRemu = False
         End If
 
         If Me.cambioRubVia AndAlso Not frmPrincipal.oPam.Llevar("W04NET", _
@@ -382,6 +404,8 @@ Public Class frmCodigos
                                                                 Me.esNuevoRubVia) Then
             MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.None
+        ElseIf Me.cambioRubVia Then
+            Me.esNuevoRubVia = False
         End If
     End Sub
 

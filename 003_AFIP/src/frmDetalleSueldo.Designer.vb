@@ -133,6 +133,7 @@ Partial Class frmDetalleSueldo
         GridViewTextBoxColumn5.DataType = GetType(Decimal)
         GridViewTextBoxColumn5.EnableExpressionEditor = False
         GridViewTextBoxColumn5.FieldName = "R_SAC_BRUTO"
+        GridViewTextBoxColumn5.FormatInfo = New System.Globalization.CultureInfo("es-AR")
         GridViewTextBoxColumn5.FormatString = "{0:C}"
         GridViewTextBoxColumn5.HeaderText = "SAC Bruto"
         GridViewTextBoxColumn5.Name = "cSacBruto"

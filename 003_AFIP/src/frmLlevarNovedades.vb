@@ -69,22 +69,32 @@ Public Class frmLlevarNovedades
         Try
             pCodGan = Short.Parse(frmPrincipal.oPam.Traer("W04NET", "W04_CODGAN", Nothing).Rows(0)("P_VALOR"))
         Catch ex As Exception
-            strError = frmPrincipal.oPam.MessageError
+            ' Traer gives Nothing when the read fails, with the reason in MessageError; a missing
+            ' W04_CODGAN row or a value that is not a short number throws with its own message.
+            strError = If(TypeOf ex Is NullReferenceException, frmPrincipal.oPam.MessageError, ex.Message)
             Exit Sub
         End Try
         ' All reads and saves share this one transaction, which is committed only after every row
         ' is written.
         Dim trans As SqlClient.SqlTransaction = frmPrincipal.oGan.EmpezarTransaccion(IsolationLevel.ReadCommitted)
-        For Each r As DataRow In frmPrincipal.oGan.TraerRetencionesPorLegajo(desde, hasta, bajas, trans).Rows
-            ' Rows whose A_RETENER is zero are skipped. The first failed save cancels the whole
-            ' transaction, so either every non-zero withholding is stored or none is.
-            If Decimal.Parse(r("A_RETENER")) <> 0.0D _
-            AndAlso Not frmPrincipal.oSue.GrabarNovedad(desdeW2, "L"c, CLng(r("P_LEGAJO")), pCodGan, CDec(r("A_RETENER")), DateSerial(hasta.Year, hasta.Month, 1), "W80NET", Nothing, 0, 0, "", trans) Then
-                strError = frmPrincipal.oSue.MessageError
-                frmPrincipal.oGan.CancelarTransaccion(trans)
-                Exit Sub
-            End If
-        Next
+        Try
+            For Each r As DataRow In frmPrincipal.oGan.TraerRetencionesPorLegajo(desde, hasta, bajas, trans).Rows
+                ' Rows whose A_RETENER is zero are skipped. The first failed save cancels the whole
+                ' transaction, so either every non-zero withholding is stored or none is.
+                If Decimal.Parse(r("A_RETENER")) <> 0.0D _
+                AndAlso Not frmPrincipal.oSue.GrabarNovedad(desdeW2, "L"c, CLng(r("P_LEGAJO")), pCodGan, CDec(r("A_RETENER")), DateSerial(hasta.Year, hasta.Month, 1), "W80NET", Nothing, 0, 0, "", trans) Then
+                    strError = frmPrincipal.oSue.MessageError
+                    frmPrincipal.oGan.CancelarTransaccion(trans)
+                    Exit Sub
+                End If
+            Next
+        Catch ex As Exception
+            ' The query failed (Nothing, with the reason in MessageError) or an amount does not read
+            ' as a number: nothing is kept, as for a failed save.
+            strError = If(TypeOf ex Is NullReferenceException, frmPrincipal.oGan.MessageError, ex.Message)
+            frmPrincipal.oGan.CancelarTransaccion(trans)
+            Exit Sub
+        End Try
         frmPrincipal.oGan.ConfirmarTransaccion(trans)
     End Sub
 

@@ -191,7 +191,7 @@ Public Class frmParametros
 
     ''' <summary>
     ''' A cambio flag set to True means the field is sent to Llevar on Aceptar. The flags are never
-    ''' reset, so a retry after a failed save sends every marked field again.
+    ''' reset, so a retry after a failed save sends every marked field again (as an update once saved).
     ''' </summary>
     Dim cambioTipoFecha As Boolean = False
     Dim cambioNoRemu As Boolean = False
@@ -204,8 +204,8 @@ Public Class frmParametros
     Dim cambioHS100T As Boolean = False
 
     ''' <summary>
-    ''' An esNuevo flag is True only when the key had no row at load. It is forwarded as the last
-    ''' argument of Llevar.
+    ''' An esNuevo flag is True only when the key had no row at load, until it is saved. It is
+    ''' forwarded as the last argument of Llevar, so a retry updates a key already inserted.
     ''' </summary>
     Dim esNuevoTipoFecha As Boolean = False
     Dim esNuevoNoRemu As Boolean = False
@@ -231,6 +231,8 @@ Public Class frmParametros
             If Not frmPrincipal.oPam.Llevar("W80NET", "G4TA_COMO", comboTipoFecha.SelectedValue, parametro, "C", esNuevoTipoFecha) Then
                 MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 DialogResult = DialogResult.None
+            Else
+                esNuevoTipoFecha = False
             End If
         End If
 
@@ -239,6 +241,8 @@ Public Class frmParametros
             If Not frmPrincipal.oPam.Llevar("W80NET", "G4TA_NOREMU", comboNoRemunerativo.SelectedValue, parametro, "C", esNuevoNoRemu) Then
                 MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 DialogResult = DialogResult.None
+            Else
+                esNuevoNoRemu = False
             End If
         End If
 
@@ -247,6 +251,8 @@ Public Class frmParametros
             If Not frmPrincipal.oPam.Llevar("W80NET", "G4TA_VIATICO", comboViaticos.SelectedValue, parametro, "C", esNuevoViaticos) Then
                 MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 DialogResult = DialogResult.None
+            Else
+                esNuevoViaticos = False
             End If
         End If
 
@@ -255,6 +261,8 @@ Public Class frmParametros
             If Not frmPrincipal.oPam.Llevar("W80NET", "G4TA_SINDICATO", comboSindicato.SelectedValue, parametro, "C", esNuevoSindicato) Then
                 MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 DialogResult = DialogResult.None
+            Else
+                esNuevoSindicato = False
             End If
         End If
 
@@ -264,6 +272,8 @@ Public Class frmParametros
             If Not frmPrincipal.oPam.Llevar("W80NET", "G4TA_TOPE_VIA", txtTopeVia.DecimalValue, parametro, "N", esNuevoTopeVia) Then
                 MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 DialogResult = DialogResult.None
+            Else
+                esNuevoTopeVia = False
             End If
         End If
 
@@ -272,6 +282,8 @@ Public Class frmParametros
             If Not frmPrincipal.oPam.Llevar("W80NET", "G4TA_HS50D", txtHS50D.DecimalValue, parametro, "N", esNuevoHS50D) Then
                 MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 DialogResult = DialogResult.None
+            Else
+                esNuevoHS50D = False
             End If
         End If
 
@@ -280,6 +292,8 @@ Public Class frmParametros
             If Not frmPrincipal.oPam.Llevar("W80NET", "G4TA_HS50T", txtHS50T.DecimalValue, parametro, "N", esNuevoHS50T) Then
                 MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 DialogResult = DialogResult.None
+            Else
+                esNuevoHS50T = False
             End If
         End If
 
@@ -288,6 +302,8 @@ Public Class frmParametros
             If Not frmPrincipal.oPam.Llevar("W80NET", "G4TA_HS100D", txtHS100D.DecimalValue, parametro, "N", esNuevoHS100D) Then
                 MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 DialogResult = DialogResult.None
+            Else
+                esNuevoHS100D = False
             End If
         End If
 
@@ -296,6 +312,8 @@ Public Class frmParametros
             If Not frmPrincipal.oPam.Llevar("W80NET", "G4TA_HS100T", txtHS100T.DecimalValue, parametro, "N", esNuevoHS100T) Then
                 MessageBox.Show(frmPrincipal.oPam.MessageError, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 DialogResult = DialogResult.None
+            Else
+                esNuevoHS100T = False
             End If
         End If
 
@@ -305,6 +323,7 @@ Public Class frmParametros
         ' Opens the codes dialog modally. This form stays blocked until that dialog is closed.
         Dim frGACO As New frmCodigos
         frGACO.ShowDialog()
+        frGACO.Dispose()
     End Sub
 
     ''' <summary>

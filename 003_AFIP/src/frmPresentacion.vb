@@ -174,7 +174,9 @@ Public Class frmPresentacion
             Next
         Else
             MessageBox.Show("La presentación solicitada no se encuentra en el sistema", "AFIP", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            Me.Close()
+            ' The form has no window yet, so closing it here would dispose it under the caller, which
+            ' shows it next; it closes as soon as it loads instead.
+            AddHandler Me.Load, Sub() Me.Close()
         End If
         ' Runs whether or not the filing was found, so a form opened with this constructor is
         ' always read-only.
@@ -197,6 +199,7 @@ Public Class frmPresentacion
         txtDpto.Enabled = False
         txtLocalidad.Enabled = False
         comboProvincia.Enabled = False
+        comboTipoDoc.Enabled = False
         txtCodPos.Enabled = False
 
         btnAgregarFamilia.Visible = False
@@ -345,105 +348,115 @@ Public Class frmPresentacion
         ' The new sequence is one past the number of this year's filings for the legajo, so 2
         ' existing filings give 3. It is read before the transaction starts.
         Dim secuenciaPresentacion As Short = frmPrincipal.oGan.BuscarPresentacionesCorrientes(CLng(txtLegajo.Text), Date.Today.Year).Rows.Count + 1
-        Dim secuenciaPresentacionAjuste As Short = 1
         ' Every write below shares this transaction. Each failure path rolls it back before
         ' returning, and it is committed only after the record count is stored.
         Dim transaccion As System.Data.SqlClient.SqlTransaction = frmPrincipal.oGan.EmpezarTransaccion(IsolationLevel.ReadCommitted)
 
-        ' Earlier filings are marked inside the same transaction, so the marking is undone if the
-        ' header or any detail row fails to save.
-        If Not frmPrincipal.oGan.MarcarPresentacionesAnteriores(CLng(txtLegajo.Text), secuenciaPresentacion, Date.Today.Year, transaccion) Then
+        Try
+            ' Earlier filings are marked inside the same transaction, so the marking is undone if the
+            ' header or any detail row fails to save.
+            If Not frmPrincipal.oGan.MarcarPresentacionesAnteriores(CLng(txtLegajo.Text), secuenciaPresentacion, Date.Today.Year, transaccion) Then
+                frmPrincipal.oGan.CancelarTransaccion(transaccion)
+                MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Me.DialogResult = System.Windows.Forms.DialogResult.None
+                Exit Sub
+            End If
+
+            ' cargamos la presentación
+            If Not frmPrincipal.oGan.GrabarPresentacion(CLng(txtLegajo.Text), Date.Now.Year, secuenciaPresentacion, Date.Today.Date, _
+                                                        comboTipoDoc.SelectedValue, txtDocumento.Text, txtApellido.Text, txtNombre.Text, _
+                                                        comboProvincia.SelectedValue, txtCodPos.Text, txtLocalidad.Text, txtCalle.Text, _
+                                                        txtNro.Text, txtPiso.Text, txtDpto.Text, 0, False, True, transaccion) Then
+                frmPrincipal.oGan.CancelarTransaccion(transaccion)
+                MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Me.DialogResult = System.Windows.Forms.DialogResult.None
+                Exit Sub
+            End If
+
+            ' cargamos los familiares
+            For Each panelFamiliar As PanelFamiliar In listaFamilia
+                If Not frmPrincipal.oGan.GrabarFamiliar(CLng(txtLegajo.Text), Date.Today.Year, secuenciaPresentacion, Date.Today.Date, _
+                                                  panelFamiliar.GetDocumento, panelFamiliar.GetTipoDoc, panelFamiliar.GetApellido, panelFamiliar.GetNombre, _
+                                                  panelFamiliar.GetFecha, panelFamiliar.GetHasta(Date.Today.Year), panelFamiliar.GetParentesco, _
+                                                  panelFamiliar.GetPorcentaje, False, True, transaccion) Then
+                    frmPrincipal.oGan.CancelarTransaccion(transaccion)
+                    MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Me.DialogResult = System.Windows.Forms.DialogResult.None
+                    Exit Sub
+                End If
+                contador += 1
+            Next
+
+            ' cargamos las liquidaciones
+            For Each pnllq As PanelLiquidacion In listaLiquidaciones
+                If Not frmPrincipal.oGan.GrabarLiquidacion(CLng(txtLegajo.Text), Date.Today.Year, secuenciaPresentacion, Date.Today.Date, _
+                                            pnllq.GetCuitEmpleador, pnllq.GetNombreEmpleador, 0, CDec(pnllq.GetBrutoPercibido), pnllq.GetBrutoDevengado, CDec(pnllq.GetVacBruto), CDec(pnllq.GetSacBruto), _
+                                            CDec(pnllq.GetDifBruto), CDec(pnllq.GetIngNoRemunerativo), CDec(pnllq.GetIngViatico), CDec(pnllq.GetIngExento), CDec(pnllq.GetDedObraSoc), _
+                                            CDec(pnllq.GetDedSegSoc), CDec(pnllq.GetDedSindicato), CDec(pnllq.GetRetGanancia), 0D, 0D, 0D, False, transaccion) Then
+                    frmPrincipal.oGan.CancelarTransaccion(transaccion)
+                    MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Me.DialogResult = System.Windows.Forms.DialogResult.None
+                    Exit Sub
+                End If
+                contador += 1
+            Next
+
+            ' cargamos las deducciones
+            For Each pnlded As PanelDeduccion In listaDeducciones
+                If Not frmPrincipal.oGan.GrabarDeduccion(CLng(txtLegajo.Text), Date.Today.Year, secuenciaPresentacion, Date.Today.Date, _
+                                                         pnlded.GetMes, pnlded.GetTipoDoc, pnlded.GetDocumento, pnlded.GetTipo, _
+                                                         pnlded.GetDenominacion, pnlded.GetDescBasica, pnlded.GetDescAdicional, pnlded.GetMonto, False, True, transaccion) Then
+                    frmPrincipal.oGan.CancelarTransaccion(transaccion)
+                    MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Me.DialogResult = System.Windows.Forms.DialogResult.None
+                    Exit Sub
+                End If
+                contador += 1
+            Next
+
+            ' cargamos los ajustes
+            For Each pnlaj As PanelAjuste In listaAjustes
+                If Not frmPrincipal.oGan.GrabarAjuste(CLng(txtLegajo.Text), Date.Today.Year, secuenciaPresentacion, Date.Today.Date, _
+                                                         pnlaj.GetCuit, _
+                                                         pnlaj.GetTipo, pnlaj.GetDenominacion, pnlaj.GetDescBasica, pnlaj.GetDescAdicional, pnlaj.GetMonto, False, True, transaccion) Then
+                    frmPrincipal.oGan.CancelarTransaccion(transaccion)
+                    MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Me.DialogResult = System.Windows.Forms.DialogResult.None
+                    Exit Sub
+                End If
+                contador += 1
+            Next
+
+            ' cargamos los adicionales
+            For Each pnlad As PanelAdicional In listaAdicionales
+                ' A_ANIO is read inside the transaction, and only that year reaches GrabarExentosSAC,
+                ' not the additional's code. Rows(0) throws if the code is missing (see the Catch).
+                Dim año As Integer = CInt(frmPrincipal.oGan.BuscarTipoAdicional(pnlad.GetAdiconal(), transaccion).Rows(0)("A_ANIO"))
+                If Not frmPrincipal.oGan.GrabarExentosSAC(CLng(txtLegajo.Text), Date.Today.Year, secuenciaPresentacion, Date.Today.Date, _
+                                                          CType(año, Short), False, True, transaccion) Then
+                    frmPrincipal.oGan.CancelarTransaccion(transaccion)
+                    MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Me.DialogResult = System.Windows.Forms.DialogResult.None
+                    Exit Sub
+                End If
+                contador += 1
+            Next
+
+            ' actualizamos la cantidad de registros de la presentación
+            If Not frmPrincipal.oGan.ActualizarRegistrosPresentacion(CLng(txtLegajo.Text), Date.Today.Year, secuenciaPresentacion, Date.Today.Date, contador, transaccion) Then
+                frmPrincipal.oGan.CancelarTransaccion(transaccion)
+                MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Me.DialogResult = System.Windows.Forms.DialogResult.None
+                Exit Sub
+            End If
+        Catch ex As Exception
+            ' An amount that does not read as a number, or an additional data item whose type is
+            ' missing, throws here: the transaction is rolled back as on a failed save.
             frmPrincipal.oGan.CancelarTransaccion(transaccion)
-            MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Exit Sub
-        End If
-
-        ' cargamos la presentación
-        If Not frmPrincipal.oGan.GrabarPresentacion(CLng(txtLegajo.Text), Date.Now.Year, secuenciaPresentacion, Date.Today.Date, _
-                                                    comboTipoDoc.SelectedValue, txtDocumento.Text, txtApellido.Text, txtNombre.Text, _
-                                                    secuenciaPresentacionAjuste, txtCodPos.Text, txtLocalidad.Text, txtCalle.Text, _
-                                                    txtNro.Text, txtPiso.Text, txtDpto.Text, 0, False, True, transaccion) Then
-            frmPrincipal.oGan.CancelarTransaccion(transaccion)
-            MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Exit Sub
-        End If
-
-        ' cargamos los familiares
-        For Each panelFamiliar As PanelFamiliar In listaFamilia
-            If Not frmPrincipal.oGan.GrabarFamiliar(CLng(txtLegajo.Text), Date.Today.Year, secuenciaPresentacion, Date.Today.Date, _
-                                              panelFamiliar.GetDocumento, panelFamiliar.GetTipoDoc, panelFamiliar.GetApellido, panelFamiliar.GetNombre, _
-                                              panelFamiliar.GetFecha, panelFamiliar.GetHasta(Date.Today.Year), panelFamiliar.GetParentesco, _
-                                              panelFamiliar.GetPorcentaje, False, True, transaccion) Then
-                frmPrincipal.oGan.CancelarTransaccion(transaccion)
-                MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Me.DialogResult = System.Windows.Forms.DialogResult.None
-                Exit Sub
-            End If
-            contador += 1
-        Next
-
-        ' cargamos las liquidaciones
-        For Each pnllq As PanelLiquidacion In listaLiquidaciones
-            If Not frmPrincipal.oGan.GrabarLiquidacion(CLng(txtLegajo.Text), Date.Today.Year, secuenciaPresentacion, Date.Today.Date, _
-                                        pnllq.GetCuitEmpleador, pnllq.GetNombreEmpleador, 0, CDec(pnllq.GetBrutoPercibido), pnllq.GetBrutoDevengado, CDec(pnllq.GetVacBruto), CDec(pnllq.GetSacBruto), _
-                                        CDec(pnllq.GetDifBruto), CDec(pnllq.GetIngNoRemunerativo), CDec(pnllq.GetIngViatico), CDec(pnllq.GetIngExento), CDec(pnllq.GetDedObraSoc), _
-                                        CDec(pnllq.GetDedSegSoc), CDec(pnllq.GetDedSindicato), CDec(pnllq.GetRetGanancia), 0D, 0D, 0D, False, transaccion) Then
-                frmPrincipal.oGan.CancelarTransaccion(transaccion)
-                MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Me.DialogResult = System.Windows.Forms.DialogResult.None
-                Exit Sub
-            End If
-            contador += 1
-        Next
-
-        ' cargamos las deducciones
-        For Each pnlded As PanelDeduccion In listaDeducciones
-            If Not frmPrincipal.oGan.GrabarDeduccion(CLng(txtLegajo.Text), Date.Today.Year, secuenciaPresentacion, Date.Today.Date, _
-                                                     pnlded.GetMes, pnlded.GetTipoDoc, pnlded.GetDocumento, pnlded.GetTipo, _
-                                                     pnlded.GetDenominacion, pnlded.GetDescBasica, pnlded.GetDescAdicional, pnlded.GetMonto, False, True, transaccion) Then
-                frmPrincipal.oGan.CancelarTransaccion(transaccion)
-                MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Me.DialogResult = System.Windows.Forms.DialogResult.None
-                Exit Sub
-            End If
-            contador += 1
-        Next
-
-        ' cargamos los ajustes
-        For Each pnlaj As PanelAjuste In listaAjustes
-            If Not frmPrincipal.oGan.GrabarAjuste(CLng(txtLegajo.Text), Date.Today.Year, secuenciaPresentacion, Date.Today.Date, _
-                                                     pnlaj.GetCuit, _
-                                                     pnlaj.GetTipo, pnlaj.GetDenominacion, pnlaj.GetDescBasica, pnlaj.GetDescAdicional, pnlaj.GetMonto, False, True, transaccion) Then
-                frmPrincipal.oGan.CancelarTransaccion(transaccion)
-                MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Me.DialogResult = System.Windows.Forms.DialogResult.None
-                Exit Sub
-            End If
-            contador += 1
-        Next
-
-        ' cargamos los adicionales
-        For Each pnlad As PanelAdicional In listaAdicionales
-            ' A_ANIO is read inside the transaction, and only that year reaches GrabarExentosSAC,
-            ' not the additional's code. Rows(0) assumes the code exists.
-            Dim año As Integer = CInt(frmPrincipal.oGan.BuscarTipoAdicional(pnlad.GetAdiconal(), transaccion).Rows(0)("A_ANIO"))
-            If Not frmPrincipal.oGan.GrabarExentosSAC(CLng(txtLegajo.Text), Date.Today.Year, secuenciaPresentacion, Date.Today.Date, _
-                                                      CType(año, Short), False, True, transaccion) Then
-                frmPrincipal.oGan.CancelarTransaccion(transaccion)
-                MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Me.DialogResult = System.Windows.Forms.DialogResult.None
-                Exit Sub
-            End If
-            contador += 1
-        Next
-
-        ' actualizamos la cantidad de registros de la presentación
-        If Not frmPrincipal.oGan.ActualizarRegistrosPresentacion(CLng(txtLegajo.Text), Date.Today.Year, secuenciaPresentacion, Date.Today.Date, contador, transaccion) Then
-            frmPrincipal.oGan.CancelarTransaccion(transaccion)
-            MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = System.Windows.Forms.DialogResult.None
             Exit Sub
-        End If
+        End Try
         frmPrincipal.oGan.ConfirmarTransaccion(transaccion)
         MessageBox.Show("Presentación cargada con éxito", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub

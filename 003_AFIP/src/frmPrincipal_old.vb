@@ -83,7 +83,7 @@ Public Class frmPrincipal_old
         frm.ShowDialog()
     End Sub
 
-    Private Sub picRetencion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picRetencion.Click
+    Private Sub picRetencion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picRetencion.Click, lblRetencion.Click
 
         Dim frmCalculoRetencion1 As New frmCalculoRetencion()
         ' This uses Show, not ShowDialog, so the menu stays usable and each click opens another
@@ -91,7 +91,7 @@ Public Class frmPrincipal_old
         frmCalculoRetencion1.Show()
     End Sub
 
-    Private Sub picImportarClipper_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblImportarClipper.Click
+    Private Sub picImportarClipper_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblImportarClipper.Click, picImportarClipper.Click
         Dim frm As New frmImportarClipper()
         frm.ShowDialog()
     End Sub

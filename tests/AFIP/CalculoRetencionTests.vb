@@ -93,6 +93,20 @@ Public Class CalculoRetencionTests
     End Sub
 
     <Fact>
+    Public Sub Aceptar_sin_codigo_de_ganancias_informa_el_error()
+        e.Ejecutar("DELETE FROM [dbo].[PARAMETROS] WHERE P_GRUPO = 'W04NET' AND P_CAMPO = 'W04_CODGAN'")
+        ' As at the program's start: no earlier failure of the parameters' object.
+        SueldosEntorno.Principal(Of WINDAZ4.ParametrosLogica)("oPam").MessageError = String.Empty
+        Dim f = Buscar()
+        Dim titulo(0) As String
+        Assert.True(SueldosEntorno.Dialogo(Sub() SueldosEntorno.Ctl(Of Button)(f, "btnAceptar").PerformClick(), SueldosEntorno.AlTerminar("frmLlevarNovedades", titulo)))
+        f.Dispose()
+        Assert.False(String.IsNullOrEmpty(titulo(0)))
+        Assert.NotEqual("Carga finalizada", titulo(0))
+        Assert.Equal(0, CInt(e.Valor("SELECT COUNT(*) FROM [WO001].[dbo].[NOVEDADES]")))
+    End Sub
+
+    <Fact>
     Public Sub Excel_escribe_el_archivo()
         Dim f = Buscar()
         Dim archivo As String = Path.Combine(Path.GetTempPath(), "retenciones-" & Guid.NewGuid.ToString("N") & ".xls")

@@ -129,6 +129,7 @@ Public Class PresentacionTests
         Assert.False(CBool(pres.Rows(1)("G_SIRADIG")))
         Assert.Equal(2, CInt(pres.Rows(1)("G_REGISTROS")))
         Assert.Equal("27354445552", pres.Rows(1)("G_CUIL"))
+        Assert.Equal(3, CInt(e.Valor("SELECT P_PCIA FROM [sue].[G4TA_PRESENTACION] WHERE P_LEGAJO = 4 AND G_SECUENCIA = 2")))
         Dim famRow As DataRow = e.Tabla("SELECT * FROM [sue].[G4TA_FAMILIA] WHERE P_LEGAJO = 4 AND G_SECUENCIA = 2").Rows(0)
         Assert.Equal("SOFIA", famRow("F_NOMBRE"))
         Assert.Equal(New Date(anio, 12, 31), CDate(famRow("F_FEC_HASTA")))
@@ -145,6 +146,35 @@ Public Class PresentacionTests
         Assert.Equal(2, CInt(grilla("G_SECUENCIA")))
         Assert.Equal(Date.Today, CDate(grilla("G_FEC_PRESEN")))
         Assert.False(CBool(grilla("G_SIRADIG")))
+    End Sub
+
+    <Fact>
+    Public Sub Error_al_grabar_la_cabecera_deja_la_pantalla_abierta()
+        ' Legajo 4's only presentation this year is number 2, of today, so the new one takes number
+        ' 2 too and its header clashes with it.
+        e.Ejecutar("INSERT INTO [sue].[G4TA_PRESENTACION] (P_LEGAJO, G_ANIO, G_SECUENCIA, G_FEC_PRESEN, G_APELLIDO, G_NOMBRE, G_REGISTROS, G_SIRADIG, G_ULT_PRESEN, G_FEC_ALTA) " &
+                   "VALUES (4, @anio, 2, @fecha, 'DIAZ', 'MARIA', 0, 0, 1, @fecha)", "@anio", anio, "@fecha", Date.Today)
+        Dim f As frmPresentacion = Nueva(4)
+        Assert.Single(Aceptar(f))
+        ' None keeps a modally shown form open with what was typed.
+        Assert.Equal(DialogResult.None, f.DialogResult)
+        Assert.True(CBool(e.Valor("SELECT G_ULT_PRESEN FROM [sue].[G4TA_PRESENTACION] WHERE P_LEGAJO = 4")))
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Presentacion_inexistente_avisa_y_no_se_muestra()
+        Dim f As frmPresentacion = Nothing
+        Assert.Equal({"La presentación solicitada no se encuentra en el sistema"},
+                     AfipEntorno.Mensajes(Sub() f = New frmPresentacion(9, 2024, 1, New Date(2024, 3, 15))))
+        ' As frmSiRADIG's grid opens it: shown modally right after the constructor.
+        Assert.False(SueldosEntorno.Dialogo(Sub() f.ShowDialog(),
+                                            Function(d)
+                                                If d IsNot f Then Return False
+                                                d.Close()
+                                                Return True
+                                            End Function))
+        f.Dispose()
     End Sub
 
     <Fact>
