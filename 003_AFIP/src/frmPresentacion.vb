@@ -348,6 +348,7 @@ Public Class frmPresentacion
         ' The new sequence is one past the number of this year's filings for the legajo, so 2
         ' existing filings give 3. It is read before the transaction starts.
         Dim secuenciaPresentacion As Short = frmPrincipal.oGan.BuscarPresentacionesCorrientes(CLng(txtLegajo.Text), Date.Today.Year).Rows.Count + 1
+        Dim secuenciaPresentacionAjuste As Short = 1
         ' Every write below shares this transaction. Each failure path rolls it back before
         ' returning, and it is committed only after the record count is stored.
         Dim transaccion As System.Data.SqlClient.SqlTransaction = frmPrincipal.oGan.EmpezarTransaccion(IsolationLevel.ReadCommitted)
