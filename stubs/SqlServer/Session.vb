@@ -224,7 +224,8 @@ Partial Public Class Session
                 Dim salida = (r.R.ReadByte() And 1) = 1
                 Dim ti = r.ReadType()
                 args.Add(New Arg With {.Name = nombre.ToLowerInvariant(), .Value = ToStore(r.ReadValue(ti)), .Type = ti.SqlName()})
-                If salida Then salidas.Add((args.Last, ColInfo.FromDecl(nombre, args.Last.Type.Replace("(", "_").Replace(",", "_").Replace(")", ""))))
+                Dim k = 0
+                If salida Then salidas.Add((args.Last, ColInfo.FromDecl(nombre, TypeEnc(Lexer.Lex(args.Last.Type), k))))
             End While
             CallProc(Lexer.Lex(name), args, New Scope)
             For Each s In salidas ' output parameters (sp_executesql), as SqlTransaction asks @@trancount

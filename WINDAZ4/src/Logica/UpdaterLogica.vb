@@ -45,7 +45,7 @@ Namespace Updater
             End If
             Dim base As String = Conexion.Database
             Try
-                For Each lote As String In Regex.Split(If(script, String.Empty), "^[ \t]*GO[ \t]*\r?$", RegexOptions.Multiline Or RegexOptions.IgnoreCase)
+                For Each lote As String In Regex.Split(script, "^[ \t]*GO[ \t]*\r?$", RegexOptions.Multiline Or RegexOptions.IgnoreCase)
                     If lote.Trim.Length = 0 Then Continue For
                     UltimoScript = lote.Trim
                     If Not Ejecutar(UltimoScript, trans) Then Return False
