@@ -167,10 +167,12 @@ Public Class PresentacionTests
         Dim f As frmPresentacion = Nothing
         Assert.Equal({"La presentación solicitada no se encuentra en el sistema"},
                      AfipEntorno.Mensajes(Sub() f = New frmPresentacion(9, 2024, 1, New Date(2024, 3, 15))))
-        ' As frmSiRADIG's grid opens it: shown modally right after the constructor.
+        ' As frmSiRADIG's grid opens it: shown modally right after the constructor. It must close
+        ' on its own; one still open after two seconds is closed here and fails the test.
+        Dim reloj As Stopwatch = Stopwatch.StartNew()
         Assert.False(SueldosEntorno.Dialogo(Sub() f.ShowDialog(),
                                             Function(d)
-                                                If d IsNot f Then Return False
+                                                If d IsNot f OrElse reloj.ElapsedMilliseconds < 2000 Then Return False
                                                 d.Close()
                                                 Return True
                                             End Function))
