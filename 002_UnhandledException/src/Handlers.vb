@@ -23,7 +23,7 @@ Public Class Handlers
 
     Public Property Base() As String
         Get
-            Return (Me.strBase)
+            Return Me.strBase
         End Get
         Set(ByVal Value As String)
             Me.strBase = Value
@@ -37,8 +37,8 @@ Public Class Handlers
     Public Sub ExceptionHandler(ByVal sender As Object, ByVal e As System.UnhandledExceptionEventArgs)
         ' The CType throws if the thrown object is not a System.Exception. Mail, user and base are
         ' read when the error occurs.
-        Dim Popup As New PopUp(CType(e.ExceptionObject, System.Exception), strMailError, strUsuario, strBase)
-        Popup.ShowDialog()
+        Dim ventana As New PopUp(CType(e.ExceptionObject, System.Exception), strMailError, strUsuario, strBase)
+        ventana.ShowDialog()
 
         ' ShowDialog blocks, so the process ends only after the dialog closes; Kill skips Shutdown
         ' handlers such as the settings auto-save.
@@ -47,8 +47,8 @@ Public Class Handlers
 
     'Handler for application thread exceptions
     Public Sub ThreadHandler(ByVal sender As Object, ByVal e As System.Threading.ThreadExceptionEventArgs)
-        Dim Popup As New PopUp(e.Exception, strMailError, strUsuario, strBase)
-        Popup.ShowDialog()
+        Dim ventana As New PopUp(e.Exception, strMailError, strUsuario, strBase)
+        ventana.ShowDialog()
         System.Diagnostics.Process.GetCurrentProcess.Kill()
     End Sub
 End Class
