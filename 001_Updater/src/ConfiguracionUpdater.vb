@@ -24,7 +24,7 @@ Friend Class ConfiguracionUpdater
     Private _UpdateDbDazDoc As String = "UPDATE_DAZDOC"
 
     Private _EsServerSube As Boolean = False
-    Private _EsServerUnificado As String = False
+    Private _EsServerUnificado As Boolean = False
 
 
     Public ReadOnly Property UpdateServer() As String
@@ -103,11 +103,11 @@ Friend Class ConfiguracionUpdater
     End Property
 
 
-    Public Property EsServerUnificado() As String
+    Public Property EsServerUnificado() As Boolean
         Get
             Return _EsServerUnificado
         End Get
-        Set(ByVal value As String)
+        Set(ByVal value As Boolean)
             _EsServerUnificado = value
         End Set
     End Property

@@ -29,17 +29,17 @@ Module Updater
         ' update failure, 20/21/22 configuration choice aborted, 30 bad argument. -1 covers a
         ' missing DAZ000, an unsupported server, no companies, or a bad -daz value.
         Environment.ExitCode = 5
-        Dim agrs = Environment.GetCommandLineArgs
+        Dim args = Environment.GetCommandLineArgs
         If RM.RunningVistaOrLater() Then
-            RM.RegisterApplicationRestart(String.Join(" ", agrs.Skip(1)), 128)
+            RM.RegisterApplicationRestart(String.Join(" ", args.Skip(1)), 128)
         End If
         Console.Presentacion("DAZ - Updater", "Actualizador de bases de datos", 150, 40, 150, 10000, 80)
         Console.Logear("Actualización iniciada | Versión exe: {0} | Versión dll: {1}", Assembly.GetExecutingAssembly().GetName().Version, FileVersionInfo.GetVersionInfo(IO.Path.Combine(Application.StartupPath, "WINDAZ4.dll")).FileVersion)
 
-        For parametro As Integer = 1 To agrs.Count - 1
+        For parametro As Integer = 1 To args.Count - 1
             ' Slashes become dashes and case is dropped, so /D, -d and -D select the same
             ' option.
-            Select Case agrs(parametro).Replace("/", "-").ToLower
+            Select Case args(parametro).Replace("/", "-").ToLower
                 Case "-d", "-debug"
                     LogManager.GlobalThreshold = NLog.LogLevel.Debug
                     Console.NivelLog = NLog.LogLevel.Debug
@@ -58,9 +58,9 @@ Module Updater
                     updateSoloSube = True
                 Case "-daz"
                     ' If no numeric value follows -daz, the run exits with -1.
-                    If parametro + 1 < agrs.Count AndAlso IsNumeric(agrs(parametro + 1).Replace("/", "-").ToLower) Then
+                    If parametro + 1 < args.Count AndAlso IsNumeric(args(parametro + 1).Replace("/", "-").ToLower) Then
                         ' Stored as an integer, so "5" and "005" select the same company.
-                        baseDazUpdate = Integer.Parse(agrs(parametro + 1).Replace("/", "-").ToLower)
+                        baseDazUpdate = Integer.Parse(args(parametro + 1).Replace("/", "-").ToLower)
                     Else
                         Console.Error("La base de datos indicada no es correcta")
                         Environment.Exit(-1)
@@ -79,7 +79,7 @@ Module Updater
                     Console.WriteLine("-h,  -help, -?" & vbTab & vbTab & "Muestra esta ayuda")
                     Environment.Exit(0)
                 Case Else
-                    Console.Error("El parámetro {0} ingresado no es válido", agrs(parametro))
+                    Console.Error("El parámetro {0} ingresado no es válido", args(parametro))
                     Environment.Exit(30)
             End Select
         Next
@@ -187,8 +187,7 @@ Module Updater
         Dim reintentar As Boolean = True
 
         Dim param As New ParametrosLogica
-        'Pudo hacer el update
-        Dim okUpd As Boolean = False
+        Dim empresasAgregadas As Boolean = False
 
         Dim configUpd As New ConfiguracionUpdater
 
@@ -312,7 +311,7 @@ Module Updater
             'Tipo de server
             Console.InfoAutoSubir("Determinando tipo de server")
             configUpd.EsServerSube = CBool(param.Valor("ES_SERVER_SUBE", "L", Nothing))
-            If configUpd.EsServerSube Then configUpd.EsServerUnificado = CStr(param.Valor("ES_SERVER_UNIFICADO", "L", Nothing))
+            If configUpd.EsServerSube Then configUpd.EsServerUnificado = CBool(param.Valor("ES_SERVER_UNIFICADO", "L", Nothing))
             Console.InfoAuto("Server SUBE = " & configUpd.EsServerSube)
             Console.InfoAutoBajar("Server unificado = " & configUpd.EsServerUnificado)
 
@@ -320,8 +319,7 @@ Module Updater
             Console.InfoAutoSubir("Verificando base DAZDOC")
             Console.TraceAuto("Ejecutando DAZ_UPDATE_CREATE_DAZDOC")
             oUpt.CrearDAZDOC(Nothing, errorMessage)
-            If String.IsNullOrEmpty(errorMessage) Then
-            Else
+            If Not String.IsNullOrEmpty(errorMessage) Then
                 Console.WarnAuto("Error verificando/creando la base DAZDOC - " & errorMessage)
             End If
             Console.SuccessAutoBajar("DAZDOC correcta")
@@ -332,10 +330,9 @@ Module Updater
             ' TPTExxx are skipped.
             If Not baseDazUpdate.HasValue Then
                 Console.InfoAutoSubir("Obteniendo diferencias en DAZ000")
-                Dim db_update As String
                 ' A SUBE-only server takes DAZ000 from the SUBE 000 update base. Any other
                 ' server, including a unified one, takes it from UpdateDb000.
-                db_update = If(Not configUpd.EsServerSube OrElse configUpd.EsServerUnificado, configUpd.UpdateDb000, configUpd.UpdateDbSube000)
+                Dim db_update As String = If(Not configUpd.EsServerSube OrElse configUpd.EsServerUnificado, configUpd.UpdateDb000, configUpd.UpdateDbSube000)
                 Console.TraceAuto("Base origen:  " & db_update)
                 Console.TraceAuto("Base destino: DAZ000")
 
@@ -386,10 +383,10 @@ Module Updater
                                 reintentar = True
                                 Continue While
                             Else
-                                ' okUpd is True only when companies were added through the
-                                ' dialog in this run. It later suppresses removal of obsolete
-                                ' tables for every base.
-                                okUpd = True
+                                ' empresasAgregadas is True only when companies were added
+                                ' through the dialog in this run. It later suppresses removal
+                                ' of obsolete tables for every base.
+                                empresasAgregadas = True
                             End If
                         Else
                             Console.InfoAuto("No se agregan empresas, saliendo...")
@@ -449,9 +446,9 @@ Module Updater
                 'Obtengo diferencias en la DAZDOC
                 If Not baseDazUpdate.HasValue Then
                     Console.InfoAuto("Obteniendo diferencias en DAZDOC")
-                    Dim daydoc As New UpdateScript("DAZDOC", configUpd.UpdateDbDazDoc, False, False, False, False, False)
-                    daydoc.Script = CompararBases(conDazUpd.Conexion, configUpd.UpdateDbDazDoc, conDaz.Conexion, daydoc.Base, ConfigCompare.Compare_COmpleto)
-                    updates.Add(daydoc)
+                    Dim dazdoc As New UpdateScript("DAZDOC", configUpd.UpdateDbDazDoc, False, False, False, False, False)
+                    dazdoc.Script = CompararBases(conDazUpd.Conexion, configUpd.UpdateDbDazDoc, conDaz.Conexion, dazdoc.Base, ConfigCompare.Compare_COmpleto)
+                    updates.Add(dazdoc)
                 Else
                     Console.Trace("No se compara la DAZDOC por ejecutarse en modo de solo una daz")
                 End If
@@ -474,9 +471,9 @@ Module Updater
                     Console.InfoAutoSubir("Obteniendo diferencias en WOXXX")
                     For Each codEmp As String In empresas
                         Console.InfoAuto("Obteniendo diferencias en WO" & codEmp)
-                        Dim co As New UpdateScript("WO" & codEmp, configUpd.UpdateDbWo, False, False, False, False, False)
-                        co.Script = CompararBases(conDazUpd.Conexion, configUpd.UpdateDbWo, conDaz.Conexion, co.Base, ConfigCompare.Compare_SP_Function)
-                        updates.Add(co)
+                        Dim wo As New UpdateScript("WO" & codEmp, configUpd.UpdateDbWo, False, False, False, False, False)
+                        wo.Script = CompararBases(conDazUpd.Conexion, configUpd.UpdateDbWo, conDaz.Conexion, wo.Base, ConfigCompare.Compare_SP_Function)
+                        updates.Add(wo)
                     Next
                     Console.DisminuirTab(1)
                 Else
@@ -546,8 +543,8 @@ Module Updater
                     Environment.ExitCode = 12
                     Return
                 End If
-                Dim debBase As String = conDaz.Conexion.Database
-                Dim debBase_upd = conDazUpd.Conexion.Database
+                Dim baseAnterior As String = conDaz.Conexion.Database
+                Dim baseAnteriorUpd = conDazUpd.Conexion.Database
                 ' EliminarTabla and LlevarParametros use table names without a database, so
                 ' both connections are first pointed at the base being updated and at the
                 ' update DAZ base. Both are restored below because the code tables later in
@@ -557,7 +554,7 @@ Module Updater
 
                 ' Obsolete tables are removed only for bases flagged for it, and only when no
                 ' companies were added in this run.
-                If update.BorraTablasObsoletas AndAlso Not okUpd Then
+                If update.BorraTablasObsoletas AndAlso Not empresasAgregadas Then
                     Console.InfoAutoSubir("Eliminando tablas obsoletas")
 
                     Dim tablas(,) As String = {{"rrhh", "ESTADOS_RUBROS"},
@@ -565,9 +562,7 @@ Module Updater
                                                {"rrhh", "ASISTE"},
                                                {"rrhh", "ESTADOS"}}
 
-                    ' tablas.Length counts every element of the 4x2 array, which is 8.
-                    ' Dividing by 2 gives 4 rows, so the loop runs 0 To 3.
-                    For tabla As Integer = 0 To (tablas.Length / 2) - 1
+                    For tabla As Integer = 0 To tablas.GetUpperBound(0)
                         EliminarTabla(conDaz, trans, tablas(tabla, 0), tablas(tabla, 1))
                     Next
 
@@ -584,8 +579,8 @@ Module Updater
                     End If
                 End If
 
-                conDaz.ChangeDatabase(debBase)
-                conDazUpd.ChangeDatabase(debBase_upd)
+                conDaz.ChangeDatabase(baseAnterior)
+                conDazUpd.ChangeDatabase(baseAnteriorUpd)
 
                 Console.DisminuirTab(1)
                 Console.SuccessAuto("Base de datos {0} actualizada correctamente", update.Base)
@@ -610,7 +605,7 @@ Module Updater
             If Not configUpd.EsServerSube OrElse configUpd.EsServerUnificado Then
                 ' A failed TA_USR load ends the process here with exit code still 5, and the
                 ' other code tables are not loaded.
-                If TraerInfo(configUpd, conDazUpd, conDaz, "TA_USR") = False Then
+                If Not TraerInfo(configUpd, conDazUpd, conDaz, "TA_USR") Then
                     Return
                 Else
                     Console.DebugAuto("Ejecutando SP: DAZ_UPDATE_TA_USR_UNICO")
@@ -650,7 +645,7 @@ Module Updater
                         Continue For
                     End If
                     Console.DebugAutoSubir("Base {0} - Origen: {1}", upd.Base, configUpd.UpdateDbSube)
-                    Dim baseDAZ_debug As String = conDaz.Conexion.Database
+                    Dim baseAnterior As String = conDaz.Conexion.Database
                     ' LlenarTabla deletes and inserts without a database name, so conDaz is
                     ' switched to the target base and restored afterwards.
                     conDaz.ChangeDatabase(upd.Base)
@@ -661,13 +656,13 @@ Module Updater
                     LlenarTabla(conDazUpd, conDaz, configUpd.UpdateDbSube, "SUBE_DISPOSITIVOS_MODELOS")
                     LlenarTabla(conDazUpd, conDaz, configUpd.UpdateDbSube, "SUBE_PROVEEDORES")
 
-                    conDaz.ChangeDatabase(baseDAZ_debug)
+                    conDaz.ChangeDatabase(baseAnterior)
                 Next
                 Console.DisminuirTab(1)
             End If
 
             If configUpd.EsServerUnificado OrElse Not configUpd.EsServerSube Then
-                Dim baseDebugDaz As String = conDaz.Conexion.Database
+                Dim baseAnterior As String = conDaz.Conexion.Database
                 ' TA_SIS and TA_PRG are named without a database, so conDaz points at DAZ000
                 ' while systems are copied.
                 conDaz.ChangeDatabase("DAZ000")
@@ -678,7 +673,7 @@ Module Updater
                     LlenarTabla(conDazUpd, conDaz, configUpd.UpdateDb000, "TA_PRG")
                     Console.DisminuirTab(1)
                 End If
-                conDaz.ChangeDatabase(baseDebugDaz)
+                conDaz.ChangeDatabase(baseAnterior)
             End If
 
             Environment.ExitCode = 0
@@ -866,7 +861,7 @@ Module Updater
     Private Function CorrerActualizacion(ByVal oUpt As UpdaterLogica, ByVal update As UpdateScript, ByVal transaccion As SqlTransaction) As Boolean
         Console.InfoAuto("Ejecutando scripts de actualización para " & update.Base)
         If Not update.Obligatorio Then transaccion.Save(update.Base)
-        If oUpt.EjecutarUpdate(update.Script, transaccion) = True Then
+        If oUpt.EjecutarUpdate(update.Script, transaccion) Then
             oUpt.LoggearUpdate(update.Base, True, "Actualización correcta", update.Script, transaccion)
             Console.SuccessAuto("Actualización correcta")
         Else
@@ -881,7 +876,7 @@ Module Updater
             Console.ErrorAuto(String.Format("Error al intentar actualizar {0}: {1}", update.Base, msg))
             ' Only a mandatory base makes the caller stop with exit code 12. An optional base
             ' returns True.
-            Return If(update.Obligatorio, False, True)
+            Return Not update.Obligatorio
         End If
         Return True
     End Function
@@ -955,8 +950,7 @@ Module Updater
             ' Without column mappings the bulk copy maps by position, so PARAMETROS needs the
             ' same column order in origin and destination.
             Dim bulkCopy As New SqlBulkCopy(destino.Conexion, SqlBulkCopyOptions.Default, transaccion) With {.DestinationTableName = "PARAMETROS"}
-            Dim rows As DataRow() = listaNuevos.ToArray
-            bulkCopy.WriteToServer(rows)
+            bulkCopy.WriteToServer(listaNuevos.ToArray)
             Console.AumentarTab(1)
             Console.DebugAutoBajar("Parámetros insertados correctamente")
 
@@ -1011,8 +1005,7 @@ Module Updater
 
             Console.DebugAuto("Sistemas: insertando")
             Dim bulkCopy As New SqlBulkCopy(destino.Conexion, SqlBulkCopyOptions.Default, trans) With {.DestinationTableName = "TA_SIS"}
-            Dim rowsNuevos As DataRow() = listaNuevos.ToArray
-            bulkCopy.WriteToServer(rowsNuevos)
+            bulkCopy.WriteToServer(listaNuevos.ToArray)
 
             sistDestino.ConfirmarTransaccion(trans)
 
@@ -1043,7 +1036,7 @@ Module Updater
         ' SELECT TOP 0 ... INTO copies only the column layout of the local table. The bulk
         ' copy below maps columns by position, so it lines up with that layout. Example: tabla
         ' TA_PAISES gives #tmpTA_PAISES and runs [DAZ_UPDATE_TA_PAISES].
-        If (Not destino.Ejecutar(String.Format("SELECT TOP 0 * INTO [{0}] FROM [{1}].[{2}]", tablaTmp, owner, tabla), trans, errmsg)) Then
+        If Not destino.Ejecutar(String.Format("SELECT TOP 0 * INTO [{0}] FROM [{1}].[{2}]", tablaTmp, owner, tabla), trans, errmsg) Then
             destino.CancelarTransaccion(trans)
             Return False
         End If
@@ -1080,7 +1073,7 @@ Module Updater
     ''' Sets a default password for the user "daz" only when the stored one decodes to empty. If
     ''' that user is not found, Rows(0) throws and False is returned.
     ''' </summary>
-    Private Function CambiarContraseñaDAZ(ByVal conexion As SqlConnection)
+    Private Function CambiarContraseñaDAZ(ByVal conexion As SqlConnection) As Boolean
         Try
             Dim userLogic As New Usuarios.UsuarioLogica
             Dim miscel As New Miscelaneas
