@@ -1,5 +1,3 @@
-Imports System.Security
-
 #Region "Nodo: 1.c. Datos/Datos_del_Empleado"
 ''' <summary>
 ''' Employee node of the declaration. direccion starts as an empty Direccion, so its fields can
