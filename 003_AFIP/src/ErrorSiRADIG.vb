@@ -1,5 +1,5 @@
 ''' <summary>
-''' Pairs an error message with the XML text it refers to. Both are stored as given, without checks.
+''' Pairs an error message with the name of the XML file it refers to. Both are stored as given, without checks.
 ''' </summary>
 Public Class ErrorSiRADIG
     Private _Mensaje As String

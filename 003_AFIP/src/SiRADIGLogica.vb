@@ -39,7 +39,7 @@ Public Class SiRADIGLogica : Inherits BaseClass
                 Dim xml As XElement = XElement.Load(archivo)
 
                 Dim existeErrores As Boolean = False
-                Dim generarErrores As Boolean = True
+                Dim procesarArchivo As Boolean = True
                 Dim existeImportado As Boolean = False
                 Dim reemplaza As Boolean = False
 
@@ -65,7 +65,7 @@ Public Class SiRADIGLogica : Inherits BaseClass
                         listaErrores.Add(New ErrorSiRADIG($"Error al buscar personal con CUIL {Presentacion.empleado.cuit}", Presentacion.nombreXml))
                         ' No employee was found, so parsing and saving are skipped and the file
                         ' ends in RECHAZADOS.
-                        generarErrores = False
+                        procesarArchivo = False
                     End If
 
                     If oGan.BuscarPresentacion(Presentacion.empleado.legajo, Presentacion.periodo, Presentacion.nroPresentacion, Presentacion.fechaPresentacion, Nothing).Rows.Count > 0 Then
@@ -77,48 +77,48 @@ Public Class SiRADIGLogica : Inherits BaseClass
                             ' The presentation already exists and reimport is off. The file counts
                             ' as imported and moves to IMPORTADOS, but nothing is saved and result
                             ' is not set.
-                            generarErrores = False
+                            procesarArchivo = False
                             existeImportado = True
                         End If
                     End If
                 End If
 
-                If generarErrores Then
+                If procesarArchivo Then
                     '
                     'parsear familia
                     '
                     existeErrores = existeErrores Or ParseFamilia(xml, Presentacion, listaErrores)
                 End If
 
-                If generarErrores Then
+                If procesarArchivo Then
                     '
                     'parsear otrosEmp
                     '
                     existeErrores = existeErrores Or ParseOtrosEmp(xml, Presentacion, listaErrores)
                 End If
 
-                If generarErrores Then
+                If procesarArchivo Then
                     '
                     'parsear deduccion
                     '
                     existeErrores = existeErrores Or ParseDeduccion(xml, Presentacion, listaErrores)
                 End If
 
-                If generarErrores Then
+                If procesarArchivo Then
                     '
                     'parsear retper
                     '
                     existeErrores = existeErrores Or ParseRetPerPago(xml, Presentacion, listaErrores)
                 End If
 
-                If generarErrores Then
+                If procesarArchivo Then
                     '
                     'parsear ajustes
                     '
                     existeErrores = existeErrores Or ParseAjuste(xml, Presentacion, listaErrores)
                 End If
 
-                If generarErrores Then
+                If procesarArchivo Then
                     '
                     'parsear adicionales
                     '
@@ -126,7 +126,7 @@ Public Class SiRADIGLogica : Inherits BaseClass
 
                 End If
 
-                If generarErrores Then
+                If procesarArchivo Then
                     '
                     ' BUSCAR NUEVOS NODOS
                     '
@@ -150,7 +150,7 @@ Public Class SiRADIGLogica : Inherits BaseClass
                 If Not test Then
 
                     ' Unknown nodes anywhere block the save, even when every known field parsed.
-                    If generarErrores AndAlso Not existeErrores Then
+                    If procesarArchivo AndAlso Not existeErrores Then
 
                         If InsertarDatosEmpleado(Presentacion, listaErrores, reemplaza) Then
                             result = True
@@ -178,8 +178,7 @@ Public Class SiRADIGLogica : Inherits BaseClass
             ' This runs after the loop. Imported files are already in IMPORTADOS, so anything
             ' still matching here goes to RECHAZADOS: failed, skipped, unmatched or carrying new
             ' nodes.
-            Dim files As String() = Directory.GetFiles(selectedPath, "*_presentacion_*.xml")
-            For Each f As String In files
+            For Each f As String In Directory.GetFiles(selectedPath, "*_presentacion_*.xml")
                 Daz.MoverArchivo(f, Path.Combine(selectedPath, "RECHAZADOS"), True)
 
             Next
@@ -201,8 +200,8 @@ Public Class SiRADIGLogica : Inherits BaseClass
             Return False
         End If
 
-        ' Marking runs first and inside the transaction, so it is undone together with the rest if
-        ' any later save fails.
+        ' Marking runs before any save and inside the transaction, so it is undone together with the
+        ' rest if any later save fails.
         If Not oGan.MarcarPresentacionesAnteriores(presentacion.empleado.legajo, presentacion.nroPresentacion, presentacion.periodo, trans) Then
             MyBase.CancelarTransaccion(trans)
             listaErrores.Add(New ErrorSiRADIG(oGan.MessageError, presentacion.nombreXml))

@@ -81,7 +81,7 @@ Public Class frmSiRADIG
 
     End Sub
 
-    Private Sub frmPrincipal_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub frmSiRADIG_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
         ' The company number is padded to three digits, e.g. 7 gives "S:\007\TXT\SIRADIG". It is
         ' preselected only if it exists.
