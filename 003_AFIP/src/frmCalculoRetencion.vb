@@ -12,13 +12,13 @@ Partial Public Class frmCalculoRetencion
     End Sub
 
     Private Sub frmCalculoRetenciones_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-        Dim dosMesesRetro As Int16 = 1
+        Dim mesesAdelante As Int16 = 1
 
         ' If the parameter returns no row, the exception is swallowed and the limit stays at one
         ' month ahead. "D" widens it to two.
         Try
             If frmPrincipal.oPam.Traer("W80NET", "G4TA_COMO", Nothing).Rows(0)("P_VALOR") = "D" Then
-                dosMesesRetro = 2
+                mesesAdelante = 2
             End If
         Catch ex As System.IndexOutOfRangeException
 
@@ -26,7 +26,7 @@ Partial Public Class frmCalculoRetencion
 
         ' For example, opened on 15 March, the latest selectable period is 15 April, or 15 May
         ' with "D".
-        dtpPeriodo.MaxDate = DateAdd(DateInterval.Month, dosMesesRetro, Today.Date)
+        dtpPeriodo.MaxDate = DateAdd(DateInterval.Month, mesesAdelante, Today.Date)
         dtpPeriodo.CustomFormat = "MM / yyyy"
         dtpPeriodo.Format = DateTimePickerFormat.Custom
 
@@ -54,7 +54,7 @@ Partial Public Class frmCalculoRetencion
         ' month. For December, Month + 1 is 13, which DateSerial rolls into next January, so one
         ' day earlier is 31 December.
         grillaRetenciones.DataSource = frmPrincipal.oGan.TraerRetencionesPorLegajo(DateSerial(dtpPeriodo.Value.Year, 1, 1), DateAdd(DateInterval.Day, -1, DateSerial(dtpPeriodo.Value.Year, dtpPeriodo.Value.Month + 1, 1)), chkBaja.Value, Nothing)
-        grillaRetenciones.AutoSizeColumnsMode = CType(2, GridViewAutoSizeColumnsMode)
+        grillaRetenciones.AutoSizeColumnsMode = GridViewAutoSizeColumnsMode.Fill
 
         btnBuscar.Enabled = True
         btnCerrar.Enabled = True

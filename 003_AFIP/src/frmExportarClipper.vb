@@ -3,11 +3,11 @@ Imports WINDAZ4
 
 Public Class frmExportarClipper
 
-    Dim threadNovedades As Thread
+    Dim threadExportar As Thread
     Dim threadUI As Thread
     Dim strError As String = String.Empty
 
-    Private Sub frmLlevarNovedades_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub frmExportarClipper_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         If Not Me.DesignMode Then
             ' The export runs off the UI thread so the form keeps painting and the loading image
             ' stays visible meanwhile.
@@ -18,13 +18,13 @@ Public Class frmExportarClipper
     End Sub
 
     Private Sub tUi()
-        threadNovedades = New Thread(AddressOf tExportar)
-        threadNovedades.IsBackground = True
-        threadNovedades.Start()
+        threadExportar = New Thread(AddressOf tExportar)
+        threadExportar.IsBackground = True
+        threadExportar.Start()
 
         ' Join blocks this worker, not the UI thread; strError is read only after the export ends,
         ' so its value is final.
-        threadNovedades.Join()
+        threadExportar.Join()
 
         If String.IsNullOrEmpty(strError) Then
             SetTextLblTitulo("Exportación finalizada")

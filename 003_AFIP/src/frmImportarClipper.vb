@@ -109,11 +109,11 @@ Public Class frmImportarClipper
         ' DateDiff counts calendar-month boundaries and ignores the day, so picking March in June
         ' gives -3 and four passes (March to June). A month after the current one gives a positive
         ' start, the loop never runs, and success is still reported.
-        For dias As Integer = DateDiff(DateInterval.Month, Today, dtpDesde.Value) To 0
+        For meses As Integer = DateDiff(DateInterval.Month, Today, dtpDesde.Value) To 0
             ' Months are always added to the first of the current month, so every p falls on day
             ' 1. From 1 May, -3 months gives 1 February, with no end-of-month clamping.
             Dim primerodemes As Date = DateAdd(DateInterval.Day, 1 - Today.Day, Today)
-            Dim p As Date = DateAdd(DateInterval.Month, dias, primerodemes)
+            Dim p As Date = DateAdd(DateInterval.Month, meses, primerodemes)
 
             ' Stops at the first month that fails. Months already processed are not undone.
             If frmPrincipal.oSue.ActualizarRubrica(p, Nothing) = False Then

@@ -391,9 +391,9 @@ Public Class frmPresentacion
             ' cargamos las liquidaciones
             For Each pnllq As PanelLiquidacion In listaLiquidaciones
                 If Not frmPrincipal.oGan.GrabarLiquidacion(CLng(txtLegajo.Text), Date.Today.Year, secuenciaPresentacion, Date.Today.Date, _
-                                            pnllq.GetCuitEmpleador, pnllq.GetNombreEmpleador, 0, CDec(pnllq.GetBrutoPercibido), pnllq.GetBrutoDevengado, CDec(pnllq.GetVacBruto), CDec(pnllq.GetSacBruto), _
-                                            CDec(pnllq.GetDifBruto), CDec(pnllq.GetIngNoRemunerativo), CDec(pnllq.GetIngViatico), CDec(pnllq.GetIngExento), CDec(pnllq.GetDedObraSoc), _
-                                            CDec(pnllq.GetDedSegSoc), CDec(pnllq.GetDedSindicato), CDec(pnllq.GetRetGanancia), 0D, 0D, 0D, False, transaccion) Then
+                                            pnllq.GetCuitEmpleador, pnllq.GetNombreEmpleador, 0, pnllq.GetBrutoPercibido, pnllq.GetBrutoDevengado, pnllq.GetVacBruto, pnllq.GetSacBruto, _
+                                            pnllq.GetDifBruto, pnllq.GetIngNoRemunerativo, pnllq.GetIngViatico, pnllq.GetIngExento, pnllq.GetDedObraSoc, _
+                                            pnllq.GetDedSegSoc, pnllq.GetDedSindicato, pnllq.GetRetGanancia, 0D, 0D, 0D, False, transaccion) Then
                     frmPrincipal.oGan.CancelarTransaccion(transaccion)
                     MessageBox.Show(frmPrincipal.oGan.MessageError, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Me.DialogResult = System.Windows.Forms.DialogResult.None

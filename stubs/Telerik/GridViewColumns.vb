@@ -5,7 +5,7 @@ Imports System.Globalization
 
 Namespace Telerik.WinControls.UI
 
-    ''' <summary>How the columns share the grid's width. Fill is 2: frmCalculoRetencion sets CType(2, ...) where frmDetalleSueldo sets Fill.</summary>
+    ''' <summary>How the columns share the grid's width.</summary>
     Public Enum GridViewAutoSizeColumnsMode
         None = 0
         Fill = 2
